@@ -437,7 +437,7 @@ Public Class GerarArquivos
         MySql += " AND DocumentoECF <> '___.___.___-__'"
         MySql += " AND DocumentoECF <> '__.___.___/___-__'"
 
-        If byNomeProduto <> "___.___.___-__" And byNomeProduto <> "__.___.___/___-__" Then
+        If byNomeProduto <> "___.___.___-__" And byNomeProduto <> "__.___.___/____-__" Then
             MySql += " AND DocumentoECF = '" & Replace(byNomeProduto, "'", "''") & "'"
         End If
 
@@ -457,7 +457,7 @@ Public Class GerarArquivos
         MySql += " AND DocumentoECF <> '___.___.___-__' "
         MySql += " AND DocumentoECF <> '__.___.___/___-__' "
 
-        If byNomeProduto <> "___.___.___-__" And byNomeProduto <> "__.___.___/___-__" Then
+        If byNomeProduto <> "___.___.___-__" And byNomeProduto <> "__.___.___/____-__" Then
             MySql += " AND DocumentoECF = '" & Replace(byNomeProduto, "'", "''") & "'"
         End If
 
@@ -478,7 +478,7 @@ Public Class GerarArquivos
         MySql += " AND Forcli.Documento <> '___.___.___-__' "
         MySql += " AND Forcli.Documento <> '__.___.___/___-__' "
 
-        If byNomeProduto <> "___.___.___-__" And byNomeProduto <> "__.___.___/___-__" Then
+        If byNomeProduto <> "___.___.___-__" And byNomeProduto <> "__.___.___/____-__" Then
             MySql += " AND Forcli.Documento = '" & Replace(byNomeProduto, "'", "''") & "'"
         End If
 
@@ -594,6 +594,8 @@ Public Class GerarArquivos
         MySql += " INNER JOIN Movimento ON Movimento.Controle = PedidoPocketPC.Controle"
         'Evita que a mesma requisição seja incluída duas vezes
         MySql += " WHERE NOT EXISTS (SELECT PAFNFCeRequisicaoExterna.ControleMovimento FROM PAFNFCeRequisicaoExterna WHERE PAFNFCeRequisicaoExterna.ControleMovimento = PedidoPocketPC.Controle)"
+        ' Os pedidos de internet também estão em PedidoPocketPC e são registrados abaixo.
+        MySql += " AND Movimento.Origem NOT IN (22, 24, 25, 26, 27, 28, 29, 30, 31, 32, 33, 34, 35)"
         MySql &= " AND Movimento.Filial = " & byTblFilial.Fields("Codigo")
         MySql += " AND Movimento.Data BETWEEN '" & sDataInicial & "' AND '" & sDataFinal & "'"
 
@@ -622,6 +624,7 @@ Public Class GerarArquivos
         MySql += " FROM Movimento"
         MySql += " INNER JOIN PedidoPocketPC ON PedidoPocketPC.Controle = Movimento.Controle"
         MySql += " WHERE Movimento.Origem IN (22, 24, 25, 26, 27, 28, 29, 30, 31, 32, 33, 34, 35)"
+        MySql += " AND NOT EXISTS (SELECT PAFNFCeRequisicaoExterna.ControleMovimento FROM PAFNFCeRequisicaoExterna WHERE PAFNFCeRequisicaoExterna.ControleMovimento = PedidoPocketPC.Controle)"
         MySql &= " AND Movimento.Filial = " & byTblFilial.Fields("Codigo")
         MySql += " AND Movimento.Data BETWEEN '" & sDataInicial & "' AND '" & sDataFinal & "'"
         Open(MySql, tblPedidoPocket, "Movimento")

@@ -4,7 +4,7 @@ Imports System.IO
 Imports iTextSharp.text
 Imports iTextSharp.text.pdf
 
-Imports CentralCompumate.Net
+Imports CentralDranolix.Net
 
 ''' <summary>
 ''' Builds the report in two passes. The table is written to a temporary PDF, then every page is
@@ -432,7 +432,7 @@ Public Class ImpressaoADO2
         vPDFTableHeaderCell = New PdfPCell(New Phrase(fColunas(vLop).Descricao, fFontHeader))
         vPDFTableHeaderCell.HorizontalAlignment = vNumCols
         vPDFTableHeaderCell.VerticalAlignment = vFont
-        vPDFTableHeaderCell.BackgroundColor = BaseColor.LIGHT_GRAY
+        vPDFTableHeaderCell.BackgroundColor = BaseColor.LightGray
 
         vPDFTableHeaderLinha.AddCell(vPDFTableHeaderCell)
       End If

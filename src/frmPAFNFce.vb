@@ -10,7 +10,7 @@ Public Class frmPAFNFce
     Dim frmGeradorDeArquivo As New frmGeradorDeArquivo
 
     Public pbURL As String = ""
-    Public pbConnection As CentralCompumate.Net.Connection = Nothing
+    Public pbConnection As CentralDranolix.Net.Connection = Nothing
     Public pbCodOperador As Integer = 0
     Public pbNomeOperador As String = ""
     Public pbCodTerminal As Integer = 0

@@ -1,0 +1,34 @@
+Imports System.Globalization
+Imports System.Threading
+
+''' <summary>
+''' A parte do programa hospedeiro: define os campos pb de frmPAFNFce e o mostra, na cultura pt-BR
+''' das máquinas dos usuários. Argumentos chave=valor: banco (o GERAL.db), url (modo serviço),
+''' impressora (porta ou arquivo), terminal, operador e nome.
+''' </summary>
+Module Exemplo
+
+    Sub Main(ByVal args() As String)
+        Dim vArgumentos As New Dictionary(Of String, String) From {
+            {"banco", "dados/GERAL.db"}, {"url", ""}, {"impressora", "impressora.txt"},
+            {"terminal", "1"}, {"operador", "1"}, {"nome", "OPERADOR"}}
+        For Each vArgumento As String In args
+            vArgumentos(Split(vArgumento, "=", 2)(0)) = Split(vArgumento, "=", 2)(1)
+        Next
+
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
+        Thread.CurrentThread.CurrentUICulture = New CultureInfo("pt-BR")
+        Application.EnableVisualStyles()
+
+        PAFNFCe.glPortaImpressora = vArgumentos("impressora")
+
+        Dim vMenu As New frmPAFNFce
+        vMenu.pbConnection = New CentralDranolix.Net.Connection With {.NetConnectionString = "Data Source=" & vArgumentos("banco")}
+        vMenu.pbURL = vArgumentos("url")
+        vMenu.pbCodTerminal = CInt(vArgumentos("terminal"))
+        vMenu.pbCodOperador = CInt(vArgumentos("operador"))
+        vMenu.pbNomeOperador = vArgumentos("nome")
+        Application.Run(vMenu)
+    End Sub
+
+End Module
