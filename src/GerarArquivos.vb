@@ -308,8 +308,8 @@ Public Class GerarArquivos
                 MyConteudo += Format(tblMovimento.Fields("NotaNFe"), "0000000000")
                 MyConteudo += CStr(tblMovimento.Fields("SerieNFe")).PadRight(3, " ")
                 ' Forcli is LEFT joined, so a note without a customer has a null Documento and is
-                ' written as 14 zeros.
-                MyConteudo += Format(glCommander.ValNull(tblMovimento.Fields("Documento"), CStr(0)), "00000000000000")
+                ' written as 14 zeros; a customer's masked document is written as its digits.
+                MyConteudo += glCommander.SoNumeros(tblMovimento.Fields("Documento"), "").PadLeft(14, "0")
                 MyConteudo += vbNewLine
 
                 If tblMovimento.Fields("Tpemis") = 9 Then
@@ -329,6 +329,7 @@ Public Class GerarArquivos
 
                     Open(MySql, TblSP, "MovimentoItem")
 
+                    Do While Not TblSP.EOF
                     MyConteudo += "J2" 'Identificação da 2ª parte: Tipo de Registro, Detalhe de Produtos e Serviços
                     MyConteudo += glCommander.SoNumeros(byTblFilial.Fields("Documento"), "")
                     MyConteudo += Format(tblMovimento.Fields("DataNFe"), "yyyyMMdd")
@@ -368,6 +369,8 @@ Public Class GerarArquivos
                     MyConteudo += CStr(tblMovimento.Fields("SerieNFe")).PadRight(3, " ")
                     MyConteudo &= tblMovimento.Fields("Chave")
                     MyConteudo += vbNewLine
+                    TblSP.MoveNext()
+                    Loop
                 End If
                 tblMovimento.MoveNext()
             Loop

@@ -27,7 +27,7 @@ INSERT INTO Movimento (Controle, Filial, Data, Natureza, Forcli, DocumentoECF, P
  (106, 1, date('now', 'localtime'), 1, NULL, '', 502, 22, 0, 44.9, 0, 0, 0);
 INSERT INTO MovimentoNFE VALUES
  (101, 1, date('now', 'localtime', '-1 day'), 65, 1001, 1, '35261211444777000161650010000010011000010010', 1, 3, 0),
- (102, 1, date('now', 'localtime', '-1 day'), 65, 1002, 1, '35261211444777000161650010000010029000010029', 9, 4, NULL),
+ (102, 1, date('now', 'localtime', '-1 day'), 65, 1002, 1, '35261211444777000161650010000010029000010029', 9, 4, 0),
  (103, 1, date('now', 'localtime'), 55, 5001, 2, '35261211444777000161550020000050011000050011', 1, 3, 0),
  (104, 1, date('now', 'localtime', '-1 day'), 65, 1003, 1, '35261211444777000161650010000010031000010031', 1, 3, 0);
 INSERT INTO MovimentoCondicaoPgto VALUES (101, 1, 38.4), (102, 2, 40), (102, 3, 21), (103, 3, 120), (104, 1, 6.5);
