@@ -4,13 +4,14 @@ Imports System.Xml
 Public Class TesteArquivoI
 
     ''' <summary>Abre o gerador no modo dado, como o menu, preenche os campos e clica no botão.</summary>
-    Public Shared Function Gerar(ByVal byPasta As String, ByVal byModo As Integer, ByVal byDataInicial As String, ByVal byDataFinal As String, Optional ByVal byCodigo As String = Nothing, Optional ByVal byNome As String = Nothing) As List(Of String)
+    Public Shared Function Gerar(ByVal byPasta As String, ByVal byModo As Integer, ByVal byDataInicial As String, ByVal byDataFinal As String, Optional ByVal byCodigo As String = Nothing, Optional ByVal byNome As String = Nothing, Optional ByVal byTipoDoc As Integer = 0) As List(Of String)
         Dim vGerador As New frmGeradorDeArquivo With {.pbTipoDoc = byModo}
         vGerador.Show()
         Controle(vGerador, "txtDataInicial").Text = byDataInicial
         Controle(vGerador, "txtDataFinal").Text = byDataFinal
         Controle(vGerador, "txtCaminhoDestino").Text = byPasta
         If byCodigo IsNot Nothing Then Controle(vGerador, "txtCodProduto").Text = byCodigo
+        If byModo = 2 Then CType(Controle(vGerador, "cmbTipoDoc"), ComboBox).SelectedIndex = byTipoDoc
         If byNome IsNot Nothing Then Controle(vGerador, "txtNomeProduto").Text = byNome
         Try
             Return Dialogos(Sub() CType(Controle(vGerador, "cmdGerarArquivo"), Button).PerformClick())
