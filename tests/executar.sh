@@ -1,7 +1,9 @@
 #!/usr/bin/env bash
-# Compila e roda os testes sob o Mono, numa tela virtual (Xvfb).
+# Compila e roda os testes sob o Mono, numa tela virtual (Xvfb), numa pasta de trabalho temporária
+# (o módulo grava ali as pastas C:\..., o log e o PDF).
 set -e
-cd "$(dirname "$0")"
-dotnet build PAFNFce.Tests.vbproj -nologo -v q
+aqui=$(cd "$(dirname "$0")" && pwd)
+dotnet build "$aqui/PAFNFce.Tests.vbproj" -nologo -v q
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-xvfb-run -a mono "$runner" bin/Debug/net48/PAFNFce.Tests.dll -parallel none -noshadow "$@"
+cd "$(mktemp -d)"
+xvfb-run -a mono "$runner" "$aqui/bin/Debug/net48/PAFNFce.Tests.dll" -parallel none -noshadow "$@"
