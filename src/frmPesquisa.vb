@@ -55,7 +55,10 @@ Public Class frmPesquisa
     End Sub
 
     Private Sub Text1_TextChanged(sender As Object, e As EventArgs) Handles Text1.TextChanged
-        CarregaLinhas()
+        ' MontaListaSQL limpa Text1 antes de montar o SQL; só a lista aberta é recarregada.
+        If Me.Visible Then
+            CarregaLinhas()
+        End If
     End Sub
 
     Private Sub Escolher()
