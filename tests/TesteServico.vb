@@ -4,7 +4,11 @@ Public Class TesteServico
     Public Sub OsJobsLeemEGravamPeloServico()
         Dim vPasta As String = Preparar()
         Dim vPorta As Integer = 18000 + New Random().Next(2000)
-        Dim vHost = Servico.Iniciar(vPasta & "GERAL.db", vPorta)
+        ' O serviço abre fora da thread da tela, que fica presa em cada chamada do cliente.
+        Dim vHost As System.ServiceModel.ServiceHost = Nothing
+        Dim vAbertura As New System.Threading.Thread(Sub() vHost = Servico.Iniciar(vPasta & "GERAL.db", vPorta))
+        vAbertura.Start()
+        vAbertura.Join()
         dbGeral = Nothing
         Try
             Dim vMenu As New frmPAFNFce With {.pbURL = "http://127.0.0.1:" & vPorta, .pbCodTerminal = 1}
