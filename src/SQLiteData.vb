@@ -245,7 +245,7 @@ Public Class SQLiteData
             ' Close resets the table first, so ReadXml builds columns from the embedded schema
             ' rather than adding to old ones.
             Close()
-            compressBeforeByte = Encoding.Default.GetBytes(compressString)
+            compressBeforeByte = Encoding.GetEncoding(28591).GetBytes(compressString)
             Using ms As New MemoryStream(compressBeforeByte)
                 Using decompressionStream As New GZipStream(ms, CompressionMode.Decompress, True)
                     _Tabela.ReadXml(decompressionStream)
@@ -273,9 +273,10 @@ Public Class SQLiteData
                 ' block; leaveOpen True keeps ms usable for this call.
                 compressBeforeByte = ms.ToArray()
             End Using
-            ' The compressed bytes travel as Encoding.Default text; SetXMLDecompress has to decode
-            ' them with the same code page to get the gzip bytes back.
-            Return Encoding.Default.GetString(compressBeforeByte)
+            ' The compressed bytes travel as Latin-1 text, which maps every byte to one character
+            ' (Encoding.Default is UTF-8 under Mono and would lose bytes); SetXMLDecompress has to
+            ' decode them with the same code page to get the gzip bytes back.
+            Return Encoding.GetEncoding(28591).GetString(compressBeforeByte)
         End Function
         Public Function GetXML(ByVal TableName As String,
                                Optional ByVal mode As XmlWriteMode = XmlWriteMode.WriteSchema) As String
@@ -798,9 +799,11 @@ Public Class SQLiteData
         End Property
 
         Private Sub MontarConexao()
+            ' An empty Password is left out: even empty, it makes the provider call sqlite3_key, which
+            ' a SQLite without encryption does not have.
             _NetConnectionString = "Data Source=" & _DataSource & ";" &
                               "Version=" & _Version & ";" &
-                              "Password=" & _pwd & ";" &
+                              If(_pwd = "", "", "Password=" & _pwd & ";") &
                               "datetimeformat=CurrentCulture;"
             If _Pooling Then
                 ' _Pooling is set only by Open and OpenThread, so setters called before them build
