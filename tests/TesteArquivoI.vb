@@ -88,3 +88,26 @@ Public Class TesteArquivoI
     End Sub
 
 End Class
+
+Public Class TestePasta
+
+    Private Shared Function Todos(ByVal byControle As Control) As IEnumerable(Of Control)
+        Return {byControle}.Concat(byControle.Controls.Cast(Of Control).SelectMany(AddressOf Todos))
+    End Function
+
+    <Fact>
+    Public Sub OBotaoDePastaDefineODestino()
+        Dim vPasta As String = Preparar()
+        Dim vGerador As New frmGeradorDeArquivo With {.pbTipoDoc = 1}
+        vGerador.Show()
+        ' Na janela "Salvar como", digita o nome e clica em Save.
+        Dialogos(Sub() CType(Controle(vGerador, "cmdPasta"), Button).PerformClick(),
+                 Sub(f)
+                     Todos(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = vPasta & "Destino"
+                     Todos(f).OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                 End Sub)
+        Assert.Equal(vPasta & "Destino", Controle(vGerador, "txtCaminhoDestino").Text)
+        vGerador.Close()
+    End Sub
+
+End Class
