@@ -15,8 +15,8 @@ Public Class TestePesquisa
                End Sub
     End Function
 
-    Private Shared Function Pesquisar(ByVal byResposta As Action(Of Form)) As frmGeradorDeArquivo
-        Dim vGerador As New frmGeradorDeArquivo With {.pbTipoDoc = 1}
+    Private Shared Function Pesquisar(ByVal byResposta As Action(Of Form), Optional ByVal byModo As Integer = 1) As frmGeradorDeArquivo
+        Dim vGerador As New frmGeradorDeArquivo With {.pbTipoDoc = byModo}
         vGerador.Show()
         Assert.Empty(Dialogos(Sub() CType(Controle(vGerador, "cmdListaProduto"), Button).PerformClick(), byResposta))
         Return vGerador
@@ -43,6 +43,14 @@ Public Class TestePesquisa
         Preparar()
         Dim vGerador = Pesquisar(Escolher("", 15, 12))
         Assert.Equal("Seleção Múltipla: 12,15", Controle(vGerador, "txtNomeProduto").Text)
+        vGerador.Close()
+    End Sub
+
+    <Fact>
+    Public Sub NaConferenciaAListaDeMesasPreencheAMesa()
+        Preparar()
+        Dim vGerador = Pesquisar(Escolher("", 5), 6)
+        Assert.Equal("5", Controle(vGerador, "txtCodProduto").Text)
         vGerador.Close()
     End Sub
 

@@ -27,7 +27,6 @@ INSERT INTO ListaPesquisa VALUES (1, 'Produtos', 'Pesquisa de Produtos', 'GERAL'
 INSERT INTO ListaPesquisaItem VALUES (1, 1, 1, 1, 0, 'Código', 'Codigo', 80);
 INSERT INTO ListaPesquisaItem VALUES (2, 1, 2, 2, 0, 'Nome', 'Nome', 300);
 INSERT INTO ListaPesquisaItem VALUES (3, 1, 3, 3, 0, 'Unidade', 'Unidade', 60);
-INSERT INTO ListaPesquisa VALUES (2, 'ComandaConsulta', 'Mesas/Comandas Abertas', 'GERAL', 'Comanda', '', '', '', 'Mesa, Comanda', 'Mesa, Comanda', 'Mesa', 0);
+INSERT INTO ListaPesquisa VALUES (2, 'ComandaConsulta', 'Mesas Abertas', 'GERAL', 'Comanda', '', 'Mesa <> 0', '', 'Mesa', 'Mesa', 'Mesa', 0);
 INSERT INTO ListaPesquisaItem VALUES (4, 2, 1, 1, 0, 'Mesa', 'Mesa', 80);
-INSERT INTO ListaPesquisaItem VALUES (5, 2, 2, 2, 0, 'Comanda', 'Comanda', 80);
-INSERT INTO ListaPesquisaItem VALUES (6, 2, 3, 3, 2, 'Itens', 'COUNT(*)', 80);
+INSERT INTO ListaPesquisaItem VALUES (5, 2, 2, 2, 0, 'Itens', 'COUNT(*)', 80);
