@@ -36,6 +36,9 @@ Public Class TesteArquivoI
         Return System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(vArquivo.InnerText))
     End Function
 
+    ''' <summary>Os registros do arquivo I de ontem e hoje no banco de exemplo.</summary>
+    Public Const TIPOS_ONTEM_E_HOJE As String = "U1,A2,A2,A2,A2,P2,P2,P2,P2,P2,E2,E2,E2,E2,E2,S2,S2,S3,S3,S3,S3,S3,J1,J1,J1,J2,J2,J2,J1,J1"
+
     <Fact>
     Public Sub GeraOArquivoIComOsRegistrosEOXmlAssinado()
         Dim vPasta As String = Preparar()
@@ -43,7 +46,7 @@ Public Class TesteArquivoI
 
         Assert.Equal({"Arquivos salvos no diretório: '" & vPasta & "'."}, vTextos)
         Dim vLinhas As String() = Linhas(vPasta, "RegistrosPAFNFCe")
-        Assert.Equal("U1,A2,A2,A2,A2,P2,P2,P2,P2,P2,E2,E2,E2,E2,E2,S2,S2,S3,S3,S3,S3,S3,J1,J1,J1,J2,J2,J2,J1,J1", String.Join(",", vLinhas.Select(Function(l) Left(l, 2))))
+        Assert.Equal(TIPOS_ONTEM_E_HOJE, String.Join(",", vLinhas.Select(Function(l) Left(l, 2))))
         Assert.Equal("U111444777000161123456789110  98765         RESTAURANTE EXEMPLO LTDA" & Space(26), vLinhas(0))
         ' Larguras fixas: cada tipo de linha tem um só tamanho.
         For Each vTipo In vLinhas.GroupBy(Function(l) Left(l, 2))
