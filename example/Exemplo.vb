@@ -19,6 +19,9 @@ Module Exemplo
         Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
         Thread.CurrentThread.CurrentUICulture = New CultureInfo("pt-BR")
         Application.EnableVisualStyles()
+        ' Sob o Mono, o cliente HTTP do modo serviço às vezes devolve a resposta pelo contexto da
+        ' tela, que está presa esperando a chamada; sem esse contexto a chamada não trava.
+        WindowsFormsSynchronizationContext.AutoInstall = False
 
         PAFNFCe.glPortaImpressora = vArgumentos("impressora")
 

@@ -8,6 +8,10 @@ Public Class TesteServico
         Dim vHost As Process = Process.Start(New ProcessStartInfo("mono", """" & GetType(Servico).Assembly.Location & """ """ & vPasta & "GERAL.db"" " & vPorta) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         vHost.StandardOutput.ReadLine()
         dbGeral = Nothing
+        ' Sob o Mono, o cliente HTTP às vezes devolve a resposta pelo contexto da tela, que está
+        ' presa na chamada; sem esse contexto a chamada não trava (o exemplo faz o mesmo).
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        System.Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         Try
             Dim vMenu As New frmPAFNFce With {.pbURL = "http://127.0.0.1:" & vPorta, .pbCodTerminal = 1}
             vMenu.Show()
@@ -30,6 +34,7 @@ Public Class TesteServico
         Finally
             vHost.Kill()
             vHost.WaitForExit()
+            WindowsFormsSynchronizationContext.AutoInstall = True
         End Try
 
         ' Com o serviço parado, a falha chega ao usuário e fica no log.
