@@ -20,8 +20,11 @@ Module Exemplo
         Thread.CurrentThread.CurrentUICulture = New CultureInfo("pt-BR")
         Application.EnableVisualStyles()
         ' Sob o Mono, o cliente HTTP do modo serviço às vezes devolve a resposta pelo contexto da
-        ' tela, que está presa esperando a chamada; sem esse contexto a chamada não trava.
+        ' tela, que está presa esperando a chamada, e reusa conexões que o servidor já fechou
+        ' (ele as fecha após 15 s paradas): sem esse contexto e com conexões paradas descartadas
+        ' antes disso, a chamada não trava.
         WindowsFormsSynchronizationContext.AutoInstall = False
+        System.Net.ServicePointManager.MaxServicePointIdleTime = 10000
 
         PAFNFCe.glPortaImpressora = vArgumentos("impressora")
 

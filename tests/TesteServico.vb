@@ -8,9 +8,9 @@ Public Class TesteServico
         Dim vHost As Process = Process.Start(New ProcessStartInfo("mono", """" & GetType(Servico).Assembly.Location & """ """ & vPasta & "GERAL.db"" " & vPorta) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         vHost.StandardOutput.ReadLine()
         dbGeral = Nothing
-        ' Sob o Mono, o cliente HTTP às vezes devolve a resposta pelo contexto da tela, que está
-        ' presa na chamada; sem esse contexto a chamada não trava (o exemplo faz o mesmo).
+        ' Os mesmos ajustes do cliente HTTP do Mono que o exemplo faz (ver Exemplo.vb).
         WindowsFormsSynchronizationContext.AutoInstall = False
+        System.Net.ServicePointManager.MaxServicePointIdleTime = 10000
         System.Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         Try
             Dim vMenu As New frmPAFNFce With {.pbURL = "http://127.0.0.1:" & vPorta, .pbCodTerminal = 1}
