@@ -203,7 +203,7 @@ Public Class frmGeradorDeArquivo
 
     Private Sub cmdPasta_Click(sender As Object, e As EventArgs) Handles cmdPasta.Click
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
-            txtCaminhoDestino.Text = SaveFileDialog1.FileName
+            txtCaminhoDestino.Text = Path.GetDirectoryName(SaveFileDialog1.FileName) & Path.DirectorySeparatorChar
         End If
     End Sub
 

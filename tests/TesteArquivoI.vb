@@ -101,16 +101,19 @@ Public Class TestePasta
     <Fact>
     Public Sub OBotaoDePastaDefineODestino()
         Dim vPasta As String = Preparar()
+        Directory.CreateDirectory(vPasta & "Destino")
         Dim vGerador As New frmGeradorDeArquivo With {.pbTipoDoc = 1}
         vGerador.Show()
-        ' Na janela "Salvar como", digita o nome e clica em Save.
+        ' Na janela "Salvar como", digita um nome dentro da pasta escolhida e clica em Save.
         Dialogos(Sub() CType(Controle(vGerador, "cmdPasta"), Button).PerformClick(),
                  Sub(f)
-                     Todos(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = vPasta & "Destino"
+                     Todos(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = vPasta & "Destino/PAF"
                      Todos(f).OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
                  End Sub)
-        Assert.Equal(vPasta & "Destino", Controle(vGerador, "txtCaminhoDestino").Text)
+        Dim vTextos = Dialogos(Sub() CType(Controle(vGerador, "cmdGerarArquivo"), Button).PerformClick())
         vGerador.Close()
+        Assert.Equal({"Arquivos salvos no diretório: '" & vPasta & "Destino/'."}, vTextos)
+        Assert.Single(Directory.GetFiles(vPasta & "Destino", "RegistrosPAFNFCe*.txt"))
     End Sub
 
 End Class
