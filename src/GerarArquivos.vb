@@ -76,11 +76,11 @@ Public Class GerarArquivos
             MySql &= " AND Movimento.Filial = " & byTblFilial.Fields("Codigo")
             MySql += " AND MovimentoNFE.Status IN (3,4)"
             MySql += " AND MovimentoNFE.StatusCancelar Not IN (3,4)"
-            ' Only the first part gets the Nivel filter and the UNION keyword, so the keyword
-            ' always sits between the two SELECTs.
+            ' Only the first part gets the Nivel filter and the UNION ALL keyword, so the keyword
+            ' always sits between the two SELECTs and equal payments of both parts all count.
             If s = 0 Then
                 MySql += " AND Movimento.Nivel <> 1"
-                MySql += " UNION"
+                MySql += " UNION ALL"
             End If
         Next
         MySql += " ) AS A"
@@ -201,13 +201,13 @@ Public Class GerarArquivos
 
         tupleX.MProgressBar.Visible = False
 
-        MySql = "SELECT A.NumeroMesa, A.DataHoraAbertura, SUM(A.ValorTotal) AS ValorTotal"
+        MySql = "SELECT A.NumeroMesa, MIN(A.DataHoraAbertura) AS DataHoraAbertura, SUM(A.ValorTotal) AS ValorTotal"
         MySql += " FROM ("
         ' SelectComandas appends to the text it receives, so "FROM (" stays in front of the
         ' derived table.
         MySql = SelectComandas(MySql)
         MySql += " ) AS A"
-        MySql += " GROUP BY A.NumeroMesa,A.DataHoraAbertura "
+        MySql += " GROUP BY A.NumeroMesa "
         MySql += " ORDER BY NumeroMesa, DataHoraAbertura ASC"
         Open(MySql, tblMovimento, "Comanda")
 
@@ -216,9 +216,8 @@ Public Class GerarArquivos
         'mesmo aquelas abertas antes do dia da geração do arquivo, e que continuem abertas), com a quantidade já 
         'vendida dos produtos e serviços que as compõem até ao momento
         Do While Not tblMovimento.EOF
-            ' Rows arrive ordered by NumeroMesa and then by opening time, so only the first row of
-            ' each number is written, with that row's own opening and total. Because NumeroMesa
-            ' starts at 0, a number of 0 is never written.
+            ' One row arrives per number, with its earliest opening and the total of all its open
+            ' lines. Because NumeroMesa starts at 0, a number of 0 is never written.
             If NumeroMesa <> tblMovimento.Fields("NumeroMesa") Then
                 Data_Comanda = tblMovimento.Fields("DataHoraAbertura")
                 MyConteudo += "S2"
@@ -338,7 +337,7 @@ Public Class GerarArquivos
                     MyConteudo &= TblSP.Fields("Nome").PadRight(100, " ")
                     MyConteudo += Replace(Format(TblSP.Fields("Quantidade"), "00000.00"), ",", "") 'Quantidade vendida do produto/serviço
 
-                    MyConteudo &= TblSP.Fields("Un").PadLeft(3, "0")
+                    MyConteudo &= TblSP.Fields("Un").PadRight(3, " ")
                     MyConteudo += Replace(Format(TblSP.Fields("ValorUnitario"), "000000.00"), ",", "") 'Valor unitário, sem os delimitadores e o ponto decimal
                     MyConteudo += Replace(Format(TblSP.Fields("ValorDesconto"), "000000.00"), ",", "")
                     MyConteudo += Replace(Format(TblSP.Fields("ValorOutrosItem"), "000000.00"), ",", "")

@@ -358,9 +358,10 @@ Public Class frmGeradorDeArquivo
                 cmdGerarArquivo.Focus()
 
                 ' A comma in glCodigo means several products were picked, for example "12,15". The
-                ' list is shown in the name box and the code field is left unchanged.
+                ' list is shown in the name box and the code field gets 0, read as no code filter.
                 If InStr(glPesquisa.glCodigo, ",") > 0 Then
                     txtNomeProduto.Text = "Seleção Múltipla: " & glPesquisa.glCodigo
+                    txtCodProduto.Text = 0
                     cmdGerarArquivo.Focus()
                 Else
                     txtCodProduto.Text = glPesquisa.glCodigo

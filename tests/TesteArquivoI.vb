@@ -42,6 +42,8 @@ Public Class TesteArquivoI
     <Fact>
     Public Sub GeraOArquivoIComOsRegistrosEOXmlAssinado()
         Dim vPasta As String = Preparar()
+        ' Um pagamento em CUPOMSMART igual ao de GERAL: os dois contam no A2.
+        dbGeral.Execute("INSERT INTO CUPOMSMART..MovimentoCondicaoPgto VALUES (1, 1, 38.4)")
         Dim vTextos = Gerar(vPasta, 1, Format(Today.AddDays(-1), "dd/MM/yyyy"), Format(Today, "dd/MM/yyyy"))
 
         Assert.Equal({"Arquivos salvos no diretório: '" & vPasta & "'."}, vTextos)
@@ -53,6 +55,10 @@ Public Class TesteArquivoI
             Assert.Single(vTipo.Select(Function(l) l.Length).Distinct)
         Next
         Assert.Contains("A2" & Format(Today.AddDays(-1), "yyyyMMdd") & "CARTAO CREDITO           1000000004000" & StrDup(24, "0"), vLinhas)
+        Assert.Contains("A2" & Format(Today.AddDays(-1), "yyyyMMdd") & "DINHEIRO                 1000000008330" & StrDup(24, "0"), vLinhas)
+        ' A mesa 5 tem duas comandas: um S2 com a abertura mais antiga e o total das duas.
+        Assert.Contains(vLinhas, Function(l) l.StartsWith("S2") And l.EndsWith("5            00000000072005        "))
+        Assert.Equal("UN ,UN ,PC ", String.Join(",", vLinhas.Where(Function(l) l.StartsWith("J2")).Select(Function(l) Mid(l, 149, 3))))
         Assert.Contains(vLinhas, Function(l) l.StartsWith("E211444777000161            15       20052000PORCAO DE BATATA") And l.Contains("PC    -000001000"))
         Assert.Contains(vLinhas, Function(l) l.StartsWith("J1") And l.Contains("0000050012  11222333000181"))
         Assert.Equal(String.Join(vbCrLf, vLinhas) & vbCrLf, ConteudoAssinado(vPasta, "RegistrosPAFNFCe", "I").Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
@@ -69,6 +75,20 @@ Public Class TesteArquivoI
         For Each vTipo As String In {"P2", "E2"}
             Assert.Equal(byEsperados, String.Join(",", vLinhas.Where(Function(l) l.StartsWith(vTipo)).Select(Function(l) CInt(Mid(l, 17, 14))).OrderBy(Function(c) c)))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub ASelecaoMultiplaDepoisDeUmCodigoFiltraOsProdutosEscolhidos()
+        Dim vPasta As String = Preparar()
+        Dim vGerador As New frmGeradorDeArquivo With {.pbTipoDoc = 1}
+        vGerador.Show()
+        Controle(vGerador, "txtCaminhoDestino").Text = vPasta
+        For Each vEscolha As Action(Of Form) In {TestePesquisa.Escolher("", 12), TestePesquisa.Escolher("", 15, 3)}
+            Dialogos(Sub() CType(Controle(vGerador, "cmdListaProduto"), Button).PerformClick(), vEscolha)
+        Next
+        Dialogos(Sub() CType(Controle(vGerador, "cmdGerarArquivo"), Button).PerformClick())
+        vGerador.Close()
+        Assert.Equal("3,15", String.Join(",", Linhas(vPasta, "RegistrosPAFNFCe").Where(Function(l) l.StartsWith("P2")).Select(Function(l) CInt(Mid(l, 17, 14))).OrderBy(Function(c) c)))
     End Sub
 
     <Fact>

@@ -3,7 +3,7 @@ Imports System.Reflection
 Public Class TestePesquisa
 
     ''' <summary>Na lista aberta, busca o texto, marca as linhas dos códigos e tecla Enter.</summary>
-    Private Shared Function Escolher(ByVal byBusca As String, ParamArray byCodigos() As Integer) As Action(Of Form)
+    Public Shared Function Escolher(ByVal byBusca As String, ParamArray byCodigos() As Integer) As Action(Of Form)
         Return Sub(vLista As Form)
                    Controle(vLista, "Text1").Text = byBusca
                    Dim vGrade As DataGridView = Controle(vLista, "grdPesquisa")
