@@ -437,14 +437,14 @@ Public Class GerarArquivos
         MySql += " AND DocumentoECF <> '000.000.000-00'"
         MySql += " AND DocumentoECF <> '00.000.000/0000-00'"
         MySql += " AND DocumentoECF <> '___.___.___-__'"
-        MySql += " AND DocumentoECF <> '__.___.___/___-__'"
+        MySql += " AND DocumentoECF <> '__.___.___/____-__'"
 
         If byNomeProduto <> "___.___.___-__" And byNomeProduto <> "__.___.___/____-__" Then
             MySql += " AND DocumentoECF = '" & Replace(byNomeProduto, "'", "''") & "'"
         End If
 
         MySql += " GROUP BY DocumentoECF "
-        MySql += " UNION"
+        MySql += " UNION ALL"
         MySql += " SELECT DocumentoECF,"
         MySql += " ISNULL((SELECT SUM(ValorNota) FROM Movimento AS M2 INNER JOIN MovimentoNFE ON MovimentoNFe.Controle = M2.Controle INNER JOIN OperacoesFiscais ON OperacoesFiscais.Codigo = M2.Natureza WHERE DataNFE BETWEEN '" & Format(lnDataInicial, "yyyy-MM-dd") & "' AND '" & Format(lnDataFinal, "yyyy-MM-dd") & "' AND MovimentoNFe.Status IN (3,4) AND ISNULL(StatusCancelar, 0) NOT IN (3,4) AND M2.DocumentoECF = Movimento.DocumentoECF AND ModeloNFE = 65 AND OperacoesFiscais.TipoOperacao = 0), 0) AS ValorVendas,"
         MySql += " ISNULL((SELECT SUM(ValorNota) FROM Movimento AS M2 INNER JOIN MovimentoNFE ON MovimentoNFe.Controle = M2.Controle INNER JOIN OperacoesFiscais ON OperacoesFiscais.Codigo = M2.Natureza WHERE DataNFE BETWEEN '" & Format(lnDataInicial, "yyyy-MM-dd") & "' AND '" & Format(lnDataFinal, "yyyy-MM-dd") & "' AND MovimentoNFe.Status IN (3,4) AND ISNULL(StatusCancelar, 0) NOT IN (3,4) AND M2.DocumentoECF = Movimento.DocumentoECF AND ModeloNFE = 65 AND OperacoesFiscais.TipoOperacao = 9), 0) AS ValorOutrasSaidas"
@@ -457,14 +457,14 @@ Public Class GerarArquivos
         MySql += " AND DocumentoECF <> '000.000.000-00'  "
         MySql += " AND DocumentoECF <> '00.000.000/0000-00' "
         MySql += " AND DocumentoECF <> '___.___.___-__' "
-        MySql += " AND DocumentoECF <> '__.___.___/___-__' "
+        MySql += " AND DocumentoECF <> '__.___.___/____-__' "
 
         If byNomeProduto <> "___.___.___-__" And byNomeProduto <> "__.___.___/____-__" Then
             MySql += " AND DocumentoECF = '" & Replace(byNomeProduto, "'", "''") & "'"
         End If
 
         MySql += " GROUP BY DocumentoECF"
-        MySql += " UNION"
+        MySql += " UNION ALL"
         MySql += " SELECT Forcli.Documento,"
         MySql += " ISNULL((SELECT SUM(ValorNota) FROM Movimento AS M2 INNER JOIN MovimentoNFE ON MovimentoNFe.Controle = M2.Controle INNER JOIN OperacoesFiscais ON OperacoesFiscais.Codigo = M2.Natureza WHERE DataNFE BETWEEN '" & Format(lnDataInicial, "yyyy-MM-dd") & "' AND '" & Format(lnDataFinal, "yyyy-MM-dd") & "' AND MovimentoNFe.Status IN (3,4) AND ISNULL(StatusCancelar, 0) NOT IN (3,4) AND M2.Forcli = Movimento.Forcli AND ModeloNFE = 55 AND OperacoesFiscais.TipoOperacao = 0), 0) AS ValorVendas, "
         MySql += " ISNULL((SELECT SUM(ValorNota) FROM Movimento AS M2 INNER JOIN MovimentoNFE ON MovimentoNFe.Controle = M2.Controle INNER JOIN OperacoesFiscais ON OperacoesFiscais.Codigo = M2.Natureza WHERE DataNFE BETWEEN '" & Format(lnDataInicial, "yyyy-MM-dd") & "' AND '" & Format(lnDataFinal, "yyyy-MM-dd") & "' AND MovimentoNFe.Status IN (3,4) AND ISNULL(StatusCancelar, 0) NOT IN (3,4) AND M2.Forcli = Movimento.Forcli AND ModeloNFE = 55 AND OperacoesFiscais.TipoOperacao = 9), 0) AS ValorOutrasSaidas "
@@ -478,7 +478,7 @@ Public Class GerarArquivos
         MySql += " AND Forcli.Documento <> '000.000.000-00' "
         MySql += " AND Forcli.Documento <> '00.000.000/0000-00' "
         MySql += " AND Forcli.Documento <> '___.___.___-__' "
-        MySql += " AND Forcli.Documento <> '__.___.___/___-__' "
+        MySql += " AND Forcli.Documento <> '__.___.___/____-__' "
 
         If byNomeProduto <> "___.___.___-__" And byNomeProduto <> "__.___.___/____-__" Then
             MySql += " AND Forcli.Documento = '" & Replace(byNomeProduto, "'", "''") & "'"

@@ -311,13 +311,14 @@ Public Class frmGeradorDeArquivo
         ValidaMesAno = False
 
         ' The text must split into month and year, for example "13/2024" gives month 13, which is
-        ' rejected. Checks stop at the first failure and focus that field.
+        ' rejected, and an unfilled "__" gives 0. Checks stop at the first failure and focus that
+        ' field.
         Dim Data() As String = Split(txtDataInicial.Text, "/")
 
-        If CDbl(Data(0)) < 1 Or CDbl(Data(0)) > 12 Then
+        If Val(Data(0)) < 1 Or Val(Data(0)) > 12 Then
             MsgBox("Mês da data incial é inválido", MsgBoxStyle.Information, "Mensagem")
             txtDataInicial.Focus()
-        ElseIf CDbl(Data(1)) < 1900 Or CDbl(Data(1)) > 2100 Then
+        ElseIf Val(Data(1)) < 1900 Or Val(Data(1)) > 2100 Then
             MsgBox("Ano da data incial é inválido", MsgBoxStyle.Information, "Mensagem")
             txtDataInicial.Focus()
 
@@ -325,10 +326,10 @@ Public Class frmGeradorDeArquivo
 
             Data = Split(txtDataFinal.Text, "/")
 
-            If CDbl(Data(0)) < 1 Or CDbl(Data(0)) > 12 Then
+            If Val(Data(0)) < 1 Or Val(Data(0)) > 12 Then
                 MsgBox("Mês da data final é inválido", MsgBoxStyle.Information, "Mensagem")
                 txtDataFinal.Focus()
-            ElseIf CDbl(Data(1)) < 1900 Or CDbl(Data(1)) > 2100 Then
+            ElseIf Val(Data(1)) < 1900 Or Val(Data(1)) > 2100 Then
                 MsgBox("Ano da data final é inválido", MsgBoxStyle.Information, "Mensagem")
                 txtDataFinal.Focus()
             Else
