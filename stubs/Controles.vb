@@ -1,7 +1,7 @@
 ' Stand-ins para os controles de terceiros dos formulários: TextBoxEx.TextBoxEx (caixa de texto com
 ' máscara), TextBox.Net.TextBoxEx (a mesma, com a busca do cadastro pelo código) e
 ' Namtuk.MyCommandButtonNET (um botão). Têm as propriedades que os designers definem; só a máscara,
-' o tipo inteiro, o Enter como Tab, a cor no foco e a busca do cadastro agem.
+' o tipo inteiro, o Enter como Tab, a cor no foco, o valor padrão e a busca do cadastro agem.
 Imports System.ComponentModel
 
 Namespace TextBoxEx
@@ -94,8 +94,13 @@ Namespace TextBoxEx
             MyBase.OnEnter(e)
         End Sub
 
+        ''' <summary>O campo deixado vazio volta a ValorPadrao, como alterado, e a busca do cadastro roda.</summary>
         Protected Overrides Sub OnLeave(e As EventArgs)
             BackColor = BackColorNormal
+            If Text = "" AndAlso ValorPadrao <> "" Then
+                Text = ValorPadrao
+                Modified = True
+            End If
             MyBase.OnLeave(e)
         End Sub
     End Class

@@ -87,6 +87,26 @@ Public Class TestePesquisa
     End Sub
 
     <Fact>
+    Public Sub OCodigoApagadoVoltaAZeroTodosOsProdutosOuNenhumaMesa()
+        Dim vPasta As String = Preparar()
+        Dim vTextos As New List(Of String)
+        For Each vModo As Integer In {1, 6}
+            Dim vGerador As New frmGeradorDeArquivo With {.pbTipoDoc = vModo}
+            vGerador.Show()
+            Controle(vGerador, "txtCaminhoDestino").Text = vPasta
+            Dim vCodigo As Control = Controle(vGerador, "txtCodProduto")
+            Dim vBotao As Button = Controle(vGerador, "cmdGerarArquivo")
+            vCodigo.Focus()
+            vCodigo.Text = ""
+            vBotao.Focus()
+            vTextos.AddRange(Dialogos(Sub() vBotao.PerformClick()))
+            vGerador.Close()
+        Next
+        Assert.Equal({"Arquivos salvos no diretório: '" & vPasta & "'.", "Informe uma numerção de Mesa."}, vTextos)
+        Assert.Equal(5, TesteArquivoI.Linhas(vPasta, "RegistrosPAFNFCe").Count(Function(l) l.StartsWith("P2")))
+    End Sub
+
+    <Fact>
     Public Sub SetarWhereParamPreencheOsMarcadores()
         Assert.Equal("x=10 AND y=10", New Pesquisa().SetarWhereParam("x=*1 AND y=*1", "10", 1))
     End Sub
