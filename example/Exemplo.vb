@@ -6,7 +6,7 @@ Imports System.Threading
 ''' das máquinas dos usuários. Argumentos chave=valor: banco (o GERAL.db), url (modo serviço),
 ''' impressora (porta ou arquivo), terminal, operador e nome.
 ''' </summary>
-Module Exemplo
+Public Module Exemplo
 
     Sub Main(ByVal args() As String)
         Dim vArgumentos As New Dictionary(Of String, String) From {
@@ -19,12 +19,12 @@ Module Exemplo
         Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
         Thread.CurrentThread.CurrentUICulture = New CultureInfo("pt-BR")
         Application.EnableVisualStyles()
-        ' Sob o Mono, o cliente HTTP do modo serviço às vezes devolve a resposta pelo contexto da
-        ' tela, que está presa esperando a chamada, e reusa conexões que o servidor já fechou
-        ' (ele as fecha após 15 s paradas): sem esse contexto e com conexões paradas descartadas
-        ' antes disso, a chamada não trava.
+        ' Sob o Mono, o cliente HTTP do modo serviço devolve a resposta pelo contexto de
+        ' sincronização da tela, que está presa esperando a chamada, e ela trava. Esse contexto já
+        ' está instalado aqui, pois a pesquisa dos globais do módulo cria o seu formulário antes
+        ' deste Main: tira-se o contexto, e nenhum outro é instalado depois.
         WindowsFormsSynchronizationContext.AutoInstall = False
-        System.Net.ServicePointManager.MaxServicePointIdleTime = 10000
+        System.Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
 
         PAFNFCe.glPortaImpressora = vArgumentos("impressora")
 

@@ -37,12 +37,12 @@ Public Module PAFNFCe
 
     ''' <summary>
     ''' Preenche byRecordset com o resultado do SQL. Cada "?" do SQL recebe um byParametros, na
-    ''' ordem. byTabela nomeia o resultado que o serviço devolve.
+    ''' ordem. byTabela nomeia o resultado que o serviço devolve, o XML em bytes UTF-8.
     ''' </summary>
     Public Sub Open(ByVal bySql As String, ByVal byRecordset As Recordset, ByVal byTabela As String, ParamArray byParametros() As Object)
         If glCommander.URL <> "" Then
             Try
-                byRecordset.SetXML(Service.glServico.OpenClient(Service.glUsr, Service.glPwd, bySql, "GERAL", byTabela, Array.ConvertAll(byParametros, Function(p) CStr(p))))
+                byRecordset.SetXML(System.Text.Encoding.UTF8.GetString(Service.glServico.OpenClient(Service.glUsr, Service.glPwd, bySql, "GERAL", byTabela, Array.ConvertAll(byParametros, Function(p) CStr(p)))))
             Catch ex As Exception
                 glCommander.GravarLog("Open falhou: " & ex.Message & " Source: " & bySql, True, "", "")
                 Throw

@@ -124,7 +124,7 @@ Namespace TextBox.Net
             If Sql = "" OrElse txtNome Is Nothing Then Exit Sub
             Dim vRegistro As New CentralDranolix.Net.Recordset
             If Service IsNot Nothing Then
-                vRegistro.SetXML(Service.OpenClient("", "", Sql, Base, "Cadastro", New String() {Text}))
+                vRegistro.SetXML(System.Text.Encoding.UTF8.GetString(Service.OpenClient("", "", Sql, Base, "Cadastro", New String() {Text})))
             Else
                 Dim vConexao As New CentralDranolix.Net.Connection With {.NetConnectionString = Base}
                 vConexao.Open()

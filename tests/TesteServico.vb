@@ -8,38 +8,62 @@ Public Class TesteServico
         Dim vHost As Process = Process.Start(New ProcessStartInfo("mono", """" & GetType(Servico).Assembly.Location & """ """ & vPasta & "GERAL.db"" " & vPorta) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         vHost.StandardOutput.ReadLine()
         dbGeral = Nothing
-        ' Os mesmos ajustes do cliente HTTP do Mono que o exemplo faz (ver Exemplo.vb).
-        WindowsFormsSynchronizationContext.AutoInstall = False
-        System.Net.ServicePointManager.MaxServicePointIdleTime = 10000
-        System.Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
-        Try
-            Dim vMenu As New frmPAFNFce With {.pbURL = "http://127.0.0.1:" & vPorta, .pbCodTerminal = 1}
-            vMenu.Show()
-            Assert.Equal({"Arquivos salvos no diretório: '" & vPasta & "'."}, TesteArquivoI.Gerar(vPasta, 3, Format(Today, "dd/MM/yyyy"), Format(Today, "dd/MM/yyyy")))
-            Assert.Equal("W1,W2,W3,W4,W4,W5", String.Join(",", TesteArquivoI.Linhas(vPasta, "RequisicoesExternas").Select(Function(l) Left(l, 2))))
-            TesteArquivoI.Gerar(vPasta, 1, Format(Today.AddDays(-1), "dd/MM/yyyy"), Format(Today, "dd/MM/yyyy"))
-            Assert.Equal(TesteArquivoI.TIPOS_ONTEM_E_HOJE, String.Join(",", TesteArquivoI.Linhas(vPasta, "RegistrosPAFNFCe").Select(Function(l) Left(l, 2))))
-            TesteArquivoI.Gerar("", 4, "", "")
-            Assert.True(File.Exists(glPortaImpressora))
+        ' O menu roda na sua linha de execução pelo hospedeiro do exemplo, depois de criado o
+        ' formulário da pesquisa, como os globais do módulo fazem antes do Main do exemplo; os jobs
+        ' correm no laço de mensagens do menu, como um clique.
+        Dim vErro As Exception = Nothing
+        Dim vFalha As Exception = Nothing
+        Dim vJobs As Action(Of Form) = Sub(vMenu)
+                                           Try
+                                               Assert.Equal({"Arquivos salvos no diretório: '" & vPasta & "'."}, TesteArquivoI.Gerar(vPasta, 3, Format(Today, "dd/MM/yyyy"), Format(Today, "dd/MM/yyyy")))
+                                               Assert.Equal("W1,W2,W3,W4,W4,W5", String.Join(",", TesteArquivoI.Linhas(vPasta, "RequisicoesExternas").Select(Function(l) Left(l, 2))))
+                                               TesteArquivoI.Gerar(vPasta, 1, Format(Today.AddDays(-1), "dd/MM/yyyy"), Format(Today, "dd/MM/yyyy"))
+                                               Assert.Equal(TesteArquivoI.TIPOS_ONTEM_E_HOJE, String.Join(",", TesteArquivoI.Linhas(vPasta, "RegistrosPAFNFCe").Select(Function(l) Left(l, 2))))
+                                               TesteArquivoI.Gerar("", 4, "", "")
+                                               Assert.True(File.Exists(glPortaImpressora))
 
-            ' O campo do código busca o nome pelo serviço.
-            Dim vGerador As New frmGeradorDeArquivo With {.pbTipoDoc = 1}
-            vGerador.Show()
-            Dim vCodigo As TextBox.Net.TextBoxEx = Controle(vGerador, "txtCodProduto")
-            vCodigo.Text = "12"
-            vCodigo.ProcuraCadastro()
-            Assert.Equal("CERVEJA LONG NECK", Controle(vGerador, "txtNomeProduto").Text)
-            vGerador.Close()
-            vMenu.Close()
+                                               ' O campo do código busca o nome pelo serviço.
+                                               Dim vGerador As New frmGeradorDeArquivo With {.pbTipoDoc = 1}
+                                               vGerador.Show()
+                                               Dim vCodigo As TextBox.Net.TextBoxEx = Controle(vGerador, "txtCodProduto")
+                                               vCodigo.Text = "12"
+                                               vCodigo.ProcuraCadastro()
+                                               Assert.Equal("CERVEJA LONG NECK", Controle(vGerador, "txtNomeProduto").Text)
+                                               vGerador.Close()
+
+                                               ' Com o serviço parado, a falha chega ao usuário.
+                                               vHost.Kill()
+                                               vHost.WaitForExit()
+                                               vFalha = Assert.ThrowsAny(Of Exception)(Sub() TesteArquivoI.Gerar(vPasta & "x", 1, Format(Today, "dd/MM/yyyy"), Format(Today, "dd/MM/yyyy")))
+                                           Catch ex As Exception
+                                               vErro = ex
+                                           Finally
+                                               vMenu.Close()
+                                           End Try
+                                       End Sub
+        Dim vTela As New Threading.Thread(Sub()
+                                              Dim vPesquisa As New Pesquisa
+                                              Dim vTimer As New Timer With {.Interval = 200}
+                                              AddHandler vTimer.Tick, Sub()
+                                                                          Dim vMenu As Form = Application.OpenForms.OfType(Of frmPAFNFce).FirstOrDefault(Function(f) f.Visible)
+                                                                          If vMenu Is Nothing Then Exit Sub
+                                                                          vTimer.Stop()
+                                                                          vJobs(vMenu)
+                                                                      End Sub
+                                              vTimer.Start()
+                                              Exemplo.Main({"url=http://127.0.0.1:" & vPorta, "impressora=" & glPortaImpressora, "terminal=1"})
+                                          End Sub) With {.IsBackground = True}
+        vTela.SetApartmentState(Threading.ApartmentState.STA)
+        Try
+            vTela.Start()
+            Assert.True(vTela.Join(TimeSpan.FromSeconds(120)), "O menu não voltou da chamada ao serviço.")
         Finally
-            vHost.Kill()
-            vHost.WaitForExit()
+            If Not vHost.HasExited Then vHost.Kill()
             WindowsFormsSynchronizationContext.AutoInstall = True
         End Try
-
-        ' Com o serviço parado, a falha chega ao usuário e fica no log.
-        Dim vErro = Assert.ThrowsAny(Of Exception)(Sub() TesteArquivoI.Gerar(vPasta & "x", 1, Format(Today, "dd/MM/yyyy"), Format(Today, "dd/MM/yyyy")))
-        Assert.Contains("Open falhou: " & vErro.Message, File.ReadAllText("Log.txt"))
+        If vErro IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(vErro).Throw()
+        ' A falha fica no log.
+        Assert.Contains("Open falhou: " & vFalha.Message, File.ReadAllText("Log.txt"))
     End Sub
 
     <Fact>

@@ -17,7 +17,7 @@ Namespace DranolixServico
         Function ExecuteClientID(ByVal usr As String, ByVal pwd As String, ByVal tipo As Integer, ByVal guid As System.Guid, ByVal source As String, ByVal xml As String, ByVal database As String, ByVal timeout As Integer) As Long
 
         <System.ServiceModel.OperationContractAttribute(Action:="http://tempuri.org/IServico/OpenClient", ReplyAction:="http://tempuri.org/IServico/OpenClientResponse")>
-        Function OpenClient(ByVal usr As String, ByVal pwd As String, ByVal source As String, ByVal database As String, ByVal tabela As String, ByVal parametros() As String) As String
+        Function OpenClient(ByVal usr As String, ByVal pwd As String, ByVal source As String, ByVal database As String, ByVal tabela As String, ByVal parametros() As String) As Byte()
     End Interface
 
     Partial Public Class ServicoClient
@@ -40,7 +40,7 @@ Namespace DranolixServico
             Return MyBase.Channel.ExecuteClientID(usr, pwd, tipo, guid, source, xml, database, timeout)
         End Function
 
-        Public Function OpenClient(ByVal usr As String, ByVal pwd As String, ByVal source As String, ByVal database As String, ByVal tabela As String, ByVal parametros() As String) As String Implements DranolixServico.IServico.OpenClient
+        Public Function OpenClient(ByVal usr As String, ByVal pwd As String, ByVal source As String, ByVal database As String, ByVal tabela As String, ByVal parametros() As String) As Byte() Implements DranolixServico.IServico.OpenClient
             Return MyBase.Channel.OpenClient(usr, pwd, source, database, tabela, parametros)
         End Function
     End Class

@@ -24,10 +24,10 @@ Public Class Servico
         Return fConexao.Execute(source)
     End Function
 
-    Public Function OpenClient(usr As String, pwd As String, source As String, database As String, tabela As String, parametros() As String) As String Implements IServico.OpenClient
+    Public Function OpenClient(usr As String, pwd As String, source As String, database As String, tabela As String, parametros() As String) As Byte() Implements IServico.OpenClient
         Dim vRegistros As New Recordset
         vRegistros.Open(source, fConexao, If(parametros, New String() {}))
-        Return vRegistros.GetXML(tabela)
+        Return System.Text.Encoding.UTF8.GetBytes(vRegistros.GetXML(tabela))
     End Function
 
     Public Shared Function Iniciar(ByVal byBanco As String, ByVal byPorta As Integer) As ServiceHost
