@@ -63,10 +63,13 @@ Public Class GerarArquivos
         MyConteudo += Left(byTblFilial.Fields("RazaoSocial"), 50).PadRight(50)
         MyConteudo += vbNewLine
         'Linha "A2" - Uma ou mais linhas - Detalhe das vendas por condições de pagamento
-        MySql = "SELECT DataNFE, NOME, TipoDocumento, SUM(Valor) AS Valor FROM("
+        MySql = "SELECT DataNFE, NOME, TipoDocumento, DocCliente, NumeroDoc, SUM(Valor) AS Valor FROM("
         For s = 0 To 1
             MySql += " SELECT MovimentoNFe.DataNFE, CondicoesPgto.NOME, "
             MySql += " CASE WHEN MovimentoNFE.ModeloNFE = '65' THEN 1 WHEN MovimentoNFE.ModeloNFE = '55' THEN 2 ELSE 3 END TipoDocumento, "
+            ' Only type 3 carries the customer's document and the note number, one line per note.
+            MySql += " CASE WHEN MovimentoNFE.ModeloNFE IN ('65', '55') THEN '' ELSE Movimento.DocumentoECF END AS DocCliente, "
+            MySql += " CASE WHEN MovimentoNFE.ModeloNFE IN ('65', '55') THEN 0 ELSE MovimentoNFE.NotaNFE END AS NumeroDoc, "
             MySql += " MovimentoCondicaoPgto.Valor"
             MySql += " FROM " & MyTables(s) & "MovimentoCondicaoPgto"
             MySql += " INNER JOIN CondicoesPgto ON CondicoesPgto.CODIGO = MovimentoCondicaoPgto.CondicaoPgto"
@@ -84,7 +87,7 @@ Public Class GerarArquivos
             End If
         Next
         MySql += " ) AS A"
-        MySql += " GROUP BY DataNFE, Nome, TipoDocumento"
+        MySql += " GROUP BY DataNFE, Nome, TipoDocumento, DocCliente, NumeroDoc"
         Open(MySql, tblMovimento, "MovimentoCondicaoPgto")
         Do While Not tblMovimento.EOF
             MyConteudo += "A2"
@@ -826,6 +829,7 @@ Public Class GerarArquivos
         Catch ex As Exception
             '*** ANOTAR O ERRO ***
             glCommander.GravarLog("Erro executando ExSql Comando (" & sSQL & ") erro (" & ex.Message & ")", True, "", "")
+            Throw
         End Try
 
         If Not tblComanda.EOF Then

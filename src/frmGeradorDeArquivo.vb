@@ -243,7 +243,7 @@ Public Class frmGeradorDeArquivo
                 Exit Sub
 
             Case 6
-                vArquivo.ConferenciaDeComandaMesa(CInt(txtCodProduto.Text), 0)
+                vArquivo.ConferenciaDeComandaMesa(CInt(Val(txtCodProduto.Text)), 0)
                 Exit Sub
         End Select
 

@@ -44,11 +44,17 @@ Public Class TesteArquivoI
         Dim vPasta As String = Preparar()
         ' Um pagamento em CUPOMSMART igual ao de GERAL: os dois contam no A2.
         dbGeral.Execute("INSERT INTO CUPOMSMART..MovimentoCondicaoPgto VALUES (1, 1, 38.4)")
+        ' Um documento de outro modelo (tipo 3) leva no A2 o documento do cliente e o seu número.
+        Dim vOntem As String = Format(Today.AddDays(-1), "yyyy-MM-dd")
+        dbGeral.Execute("INSERT INTO Movimento VALUES (109, 1, '" & vOntem & "', 1, NULL, '529.982.247-25', 0, 0, 0, 10, 0, 0, 0)")
+        dbGeral.Execute("INSERT INTO MovimentoNFE VALUES (109, 1, '" & vOntem & "', 59, 1009, 1, '35261211444777000161590010000010091000010091', 1, 3, 0)")
+        dbGeral.Execute("INSERT INTO MovimentoCondicaoPgto VALUES (109, 1, 10)")
+        dbGeral.Execute("INSERT INTO MovimentoItem VALUES (109, 1, 1, 1, 'UN', 10, 0, 0, 10, 1, 18, 0)")
         Dim vTextos = Gerar(vPasta, 1, Format(Today.AddDays(-1), "dd/MM/yyyy"), Format(Today, "dd/MM/yyyy"))
 
         Assert.Equal({"Arquivos salvos no diretório: '" & vPasta & "'."}, vTextos)
         Dim vLinhas As String() = Linhas(vPasta, "RegistrosPAFNFCe")
-        Assert.Equal(TIPOS_ONTEM_E_HOJE, String.Join(",", vLinhas.Select(Function(l) Left(l, 2))))
+        Assert.Equal(TIPOS_ONTEM_E_HOJE.Replace("U1,A2", "U1,A2,A2").Replace("J1,J1,J1,J2", "J1,J1,J1,J1,J2"), String.Join(",", vLinhas.Select(Function(l) Left(l, 2))))
         Assert.Equal("U111444777000161123456789110  98765         RESTAURANTE EXEMPLO LTDA" & Space(26), vLinhas(0))
         ' Larguras fixas: cada tipo de linha tem um só tamanho.
         For Each vTipo In vLinhas.GroupBy(Function(l) Left(l, 2))
@@ -56,6 +62,7 @@ Public Class TesteArquivoI
         Next
         Assert.Contains("A2" & Format(Today.AddDays(-1), "yyyyMMdd") & "CARTAO CREDITO           1000000004000" & StrDup(24, "0"), vLinhas)
         Assert.Contains("A2" & Format(Today.AddDays(-1), "yyyyMMdd") & "DINHEIRO                 1000000008330" & StrDup(24, "0"), vLinhas)
+        Assert.Contains("A2" & Format(Today.AddDays(-1), "yyyyMMdd") & "DINHEIRO                 3000000001000000529982247250000001009", vLinhas)
         ' A mesa 5 tem duas comandas: um S2 com a abertura mais antiga e o total das duas.
         Assert.Contains(vLinhas, Function(l) l.StartsWith("S2") And l.EndsWith("5            00000000072005        "))
         Assert.Equal("UN ,UN ,PC ", String.Join(",", vLinhas.Where(Function(l) l.StartsWith("J2")).Select(Function(l) Mid(l, 149, 3))))

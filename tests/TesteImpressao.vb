@@ -55,6 +55,7 @@ Public Class TesteImpressao
     <InlineData(4, "0", "DELETE FROM Comanda", "Nenhuma mesa/comanda aberta.")>
     <InlineData(5, "0", "DELETE FROM ComandaTransferencia", "Nenhuma transferência encontrada.")>
     <InlineData(6, "0", "", "Informe uma numerção de Mesa.")>
+    <InlineData(6, "", "", "Informe uma numerção de Mesa.")>
     <InlineData(6, "99", "", "Comanda/Mesa não encontrada.")>
     Public Sub SemDadosOuMesaErradaNadaEImpresso(ByVal byModo As Integer, ByVal byMesa As String, ByVal bySql As String, ByVal byMensagem As String)
         Preparar()
