@@ -239,6 +239,9 @@ Public Class ImpressaoADO2
     vPDFTable.DefaultCell.Border = Rectangle.NO_BORDER
 
     fContRegSubTotal = 0
+    ' The sums start at zero for every report, also when MontaImpressao runs again without Clear.
+    ReDim fSomaSubTotal(mContColuna)
+    ReDim fSomaTotal(mContColuna)
 
     fTblSelect.MoveFirst()
     While fTblSelect.EOF = False

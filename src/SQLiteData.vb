@@ -25,7 +25,7 @@ Public Class SQLiteData
         Dim _Connection As Boolean = False
 
 #Region "Montar SQL - Insert e Update"
-        Private x As Integer
+        Private x As Integer = -1
         Private Campo() As String
         Private Value() As String
         Public Enum TP As Byte
@@ -56,8 +56,8 @@ Public Class SQLiteData
                 Value = Nothing
                 x = -1
             Else
-                ' x must be -1 before the first Add, through Clear or an Add with an empty field;
-                ' x starts at 0, so skipping that leaves Campo(0) and Value(0) empty.
+                ' x is -1 before the first Add, as after Clear or an Add with an empty field, so
+                ' the first pair lands at index 0.
                 x = x + 1
                 ReDim Preserve Campo(x)
                 ReDim Preserve Value(x)
@@ -570,23 +570,9 @@ Public Class SQLiteData
             _Tabela.Reset()
 
             If Page > 0 Then
-                Dim icountfrom As Long = 1
-                ' Walks forward to the last "FROM" in the text, matched ignoring case; the count
-                ' query starts from that position.
-                Do
-                    If InStr(icountfrom + 1, Source, "FROM", CompareMethod.Text) > icountfrom Then
-                        icountfrom = InStr(icountfrom + 1, Source, "FROM", CompareMethod.Text)
-                    Else
-                        Exit Do
-                    End If
-                Loop
-                ' Example: "select a, b from t where c = 1 order by a" becomes "select count(0) as
-                ' [RowCount] from t where c = 1 " once the ORDER BY tail is cut below.
-                Dim sqlcount As String = "select count(0) as [RowCount] " & Mid(Source, icountfrom)
-                Dim iOrderby As Long = InStr(sqlcount, "ORDER BY", CompareMethod.Text)
-                If iOrderby > 1 Then
-                    sqlcount = Mid(sqlcount, 1, iOrderby - 1)
-                End If
+                ' The whole query is counted as a derived table, so a subquery in the column list
+                ' or in the WHERE clause keeps its own FROM; SQLite accepts its ORDER BY there.
+                Dim sqlcount As String = "select count(0) as [RowCount] from (" & Source & ")"
                 If ActiveConnection.NetConnectionString = "" Then
                     ' Only warns; execution goes on with the empty string.
                     MsgBox("Conection string vazio para comando: " & Source)
@@ -702,6 +688,12 @@ Public Class SQLiteData
                         Add("[" & _Row.Table.Columns(x).ColumnName & "]", _Row(x), SQLiteData.RecordsetSQLite.TP.Texto_2)
                     Case "System.Guid"
                         Add("[" & _Row.Table.Columns(x).ColumnName & "]", _Row(x).ToString, SQLiteData.RecordsetSQLite.TP.Texto_2)
+                    Case "System.Int64"
+                        ' Written with all its digits; through CDbl, 16 or more digits would lose some.
+                        Add("[" & _Row.Table.Columns(x).ColumnName & "]", _Row(x), SQLiteData.RecordsetSQLite.TP.Inteiro_1)
+                    Case "System.Byte[]"
+                        ' A blob goes as a SQLite hexadecimal literal, for example X'01FF'.
+                        Add("[" & _Row.Table.Columns(x).ColumnName & "]", If(IsDBNull(_Row(x)), "null", "X'" & BitConverter.ToString(_Row(x)).Replace("-", "") & "'"), SQLiteData.RecordsetSQLite.TP.Outro_4)
                     Case Else
                         ' Any other type takes the decimal path, which applies CDbl to the value.
                         Add("[" & _Row.Table.Columns(x).ColumnName & "]", _Row(x))

@@ -22,7 +22,7 @@ Public Class TesteSQLiteData
         Dim vConexao = Conexao()
         Dim vItens As New RecordsetSQLite
         Dim vTotal As Long
-        vItens.Open("SELECT Codigo, Nome FROM Item ORDER BY Codigo", vConexao, True, 3, 10, vTotal)
+        vItens.Open("SELECT Codigo, Nome FROM Item WHERE Codigo IN (SELECT Codigo FROM Item) ORDER BY Codigo", vConexao, True, 3, 10, vTotal)
         Assert.Equal(25, vTotal)
         Assert.Equal(5, vItens.RecordCount)
         Assert.Equal(21L, vItens.Fields("Codigo"))
@@ -67,16 +67,19 @@ Public Class TesteSQLiteData
     <Fact>
     Public Sub EndAddTransformaALinhaNovaEmPares()
         Dim vConexao = Conexao()
+        vConexao.Execute("ALTER TABLE Item ADD Foto BLOB")
         Dim vNovo As New RecordsetSQLite
         vNovo.AddNew("SELECT * FROM Item", vConexao)
-        vNovo.Fields("Codigo") = 30
+        vNovo.Fields("Codigo") = 1234567890123456
         vNovo.Fields("Nome") = "Novo"
+        vNovo.Fields("Foto") = New Byte() {1, 255}
         vNovo.EndAdd()
         vConexao.Execute("INSERT INTO Item " & vNovo.Insert())
         Dim vItens As New RecordsetSQLite
-        vItens.Open("SELECT Nome, Valor FROM Item WHERE Codigo = 30", vConexao)
+        vItens.Open("SELECT Nome, Valor, Foto FROM Item WHERE Codigo = 1234567890123456", vConexao)
         Assert.Equal("Novo", vItens.Fields("Nome"))
         Assert.Equal(0.0, vItens.Fields("Valor"))
+        Assert.Equal(New Byte() {1, 255}, vItens.Fields("Foto"))
     End Sub
 
     <Fact>
