@@ -68,6 +68,7 @@ Public Class Pesquisa
         If wtListaPesquisa.EOF Then
             MsgBox("" & byNomeLista & " inexistente no Cadastro de Listas", MsgBoxStyle.Critical)
             glSql1 = ""
+            wtListaPesquisa.Close()
             Exit Function
         End If
         glCodigoLista = wtListaPesquisa.Fields("codigo")

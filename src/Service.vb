@@ -45,6 +45,8 @@ Module Service
             If waitCursor Then
                 Cursor.Current = Cursors.Default
             End If
+            ' A faulted client refuses every later call, so a new one takes its place.
+            If glServico.State = CommunicationState.Faulted Then glServico.Abort() : CarregarURL(glServico.Endpoint.Address.Uri.AbsoluteUri)
             If msg Then
                 MessageBox.Show("ExecuteService falhou: " + ex.Message.ToString(), "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
@@ -76,6 +78,7 @@ Module Service
             If waitCursor Then
                 Cursor.Current = Cursors.Default
             End If
+            If glServico.State = CommunicationState.Faulted Then glServico.Abort() : CarregarURL(glServico.Endpoint.Address.Uri.AbsoluteUri)
             If msg Then
                 MessageBox.Show("ExecuteServiceID falhou: " + ex.Message.ToString(), "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If

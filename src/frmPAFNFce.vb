@@ -36,11 +36,11 @@ Public Class frmPAFNFce
                 Service.CarregarURL(glCommander.URL + "/servico.svc")
             Catch ex As Exception
                 MsgBox("Não foi possível carregar URL: " + ex.Message, MsgBoxStyle.Information)
-                Me.Dispose()
+                Me.Close()
             End Try
 
         ElseIf Not ConectaBase(dbGeral) Then
-            Me.Dispose()
+            Me.Close()
         End If
 
     End Sub
