@@ -45,7 +45,7 @@ Public Module PAFNFCe
                 byRecordset.SetXML(System.Text.Encoding.UTF8.GetString(Service.glServico.OpenClient(Service.glUsr, Service.glPwd, bySql, "GERAL", byTabela, Array.ConvertAll(byParametros, Function(p) CStr(p)))))
             Catch ex As Exception
                 glCommander.GravarLog("Open falhou: " & ex.Message & " Source: " & bySql, True, "", "")
-                If Service.glServico.State = ServiceModel.CommunicationState.Faulted Then Service.glServico.Abort() : Service.CarregarURL(Service.glServico.Endpoint.Address.Uri.AbsoluteUri)
+                Service.RenovarClienteComFalha()
                 Throw
             End Try
         Else

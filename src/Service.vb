@@ -22,6 +22,17 @@ Module Service
     End Sub
 
     ''' <summary>
+    ''' A faulted client refuses every later call, so after a failed call a new one for the same
+    ''' address takes its place.
+    ''' </summary>
+    Public Sub RenovarClienteComFalha()
+        If glServico.State = CommunicationState.Faulted Then
+            glServico.Abort()
+            CarregarURL(glServico.Endpoint.Address.Uri.AbsoluteUri)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Returns True when the call completes. Any exception restores the cursor, shows a message if
     ''' msg is set, is always logged with the source and gives False.
     ''' </summary>
@@ -45,8 +56,7 @@ Module Service
             If waitCursor Then
                 Cursor.Current = Cursors.Default
             End If
-            ' A faulted client refuses every later call, so a new one takes its place.
-            If glServico.State = CommunicationState.Faulted Then glServico.Abort() : CarregarURL(glServico.Endpoint.Address.Uri.AbsoluteUri)
+            RenovarClienteComFalha()
             If msg Then
                 MessageBox.Show("ExecuteService falhou: " + ex.Message.ToString(), "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
@@ -78,7 +88,7 @@ Module Service
             If waitCursor Then
                 Cursor.Current = Cursors.Default
             End If
-            If glServico.State = CommunicationState.Faulted Then glServico.Abort() : CarregarURL(glServico.Endpoint.Address.Uri.AbsoluteUri)
+            RenovarClienteComFalha()
             If msg Then
                 MessageBox.Show("ExecuteServiceID falhou: " + ex.Message.ToString(), "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
