@@ -40,8 +40,6 @@ Public Class GerarArquivos
         Dim tblMovimento As New Recordset
         Dim TblSP As New Recordset
 
-        Dim tupleX = New With {.MProgressBar = byProgressBar}
-
         RegistrosPAFNFCe = "False"
 
         sDataInicial = Format(byDataInicial, "yyyy-MM-dd")
@@ -137,10 +135,10 @@ Public Class GerarArquivos
         End If
         Open(MySql, tblMovimento, "Produto")
 
-        tupleX.MProgressBar.Minimum = 0
-        tupleX.MProgressBar.Value = 0
-        tupleX.MProgressBar.Maximum = tblMovimento.RecordCount
-        tupleX.MProgressBar.Visible = True
+        byProgressBar.Minimum = 0
+        byProgressBar.Value = 0
+        byProgressBar.Maximum = tblMovimento.RecordCount
+        byProgressBar.Visible = True
 
         Do While Not tblMovimento.EOF
             MyConteudo += "P2"
@@ -167,12 +165,12 @@ Public Class GerarArquivos
             Open(MySql, TblSP, "SP")
             tblMovimento.Fields("QuantidadeAtual") = TblSP.Fields("QtdAtual")
             tblMovimento.MoveNext()
-            tupleX.MProgressBar.Increment(1)
+            byProgressBar.Increment(1)
         Loop
 
         'Linha E2 - Uma ou mais linhas - Estoque dos produtos
-        tupleX.MProgressBar.Value = 0
-        tupleX.MProgressBar.Maximum = tblMovimento.RecordCount
+        byProgressBar.Value = 0
+        byProgressBar.Maximum = tblMovimento.RecordCount
         ' The E2 pass rewinds and reuses the rows read for P2 instead of querying again, which
         ' keeps the stored balances.
         tblMovimento.MoveFirst()
@@ -199,10 +197,10 @@ Public Class GerarArquivos
 
             MyConteudo += vbNewLine
             tblMovimento.MoveNext()
-            tupleX.MProgressBar.Increment(1)
+            byProgressBar.Increment(1)
         Loop
 
-        tupleX.MProgressBar.Visible = False
+        byProgressBar.Visible = False
 
         MySql = "SELECT A.NumeroMesa, MIN(A.DataHoraAbertura) AS DataHoraAbertura, SUM(A.ValorTotal) AS ValorTotal"
         MySql += " FROM ("
@@ -724,20 +722,19 @@ Public Class GerarArquivos
     ''' bar only signals work in progress: it moves to two of three steps before the query and is
     ''' hidden at the end.
     ''' </summary>
-    Public Sub RelMesaComandaAberta(ByVal byPorgressBar As ProgressBar)
+    Public Sub RelMesaComandaAberta(ByVal byProgressBar As ProgressBar)
 
         Dim tblComanda As New Recordset
         Dim MySql As String
         Dim AuxTexto As String = ""
-        Dim tupleX = New With {.MProgressBar = byPorgressBar}
 
 
-        tupleX.MProgressBar.Visible = True
+        byProgressBar.Visible = True
 
-        tupleX.MProgressBar.Minimum = 0
-        tupleX.MProgressBar.Maximum = 3
-        tupleX.MProgressBar.Increment(1)
-        tupleX.MProgressBar.Increment(1)
+        byProgressBar.Minimum = 0
+        byProgressBar.Maximum = 3
+        byProgressBar.Increment(1)
+        byProgressBar.Increment(1)
 
         '********** SQL para a PARTE 1 **********
         MySql = "SELECT MIN(AA.DataHoraAbertura) AS DataHoraAbertura, AA.NumeroMesa FROM("
@@ -785,7 +782,7 @@ Public Class GerarArquivos
         End If
 
 
-        tupleX.MProgressBar.Visible = False
+        byProgressBar.Visible = False
 
     End Sub
     ''' <summary>
