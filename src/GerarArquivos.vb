@@ -226,7 +226,7 @@ Public Class GerarArquivos
                 MyConteudo += Format(glCommander.ValNull(Data_Comanda, ""), "yyyyMMdd")
                 MyConteudo += Format(glCommander.ValNull(Data_Comanda, ""), "HHmmss")
                 MyConteudo += CStr(tblMovimento.Fields("NumeroMesa")).PadRight(13, " ")
-                MyConteudo += Replace(Format(glCommander.ValNull(tblMovimento.Fields("ValorTotal"), CStr(0)), "00000000000.00"), ",", "")
+                MyConteudo += Replace(Format(glCommander.ValNull(tblMovimento.Fields("ValorTotal"), "0"), "00000000000.00"), ",", "")
                 MyConteudo += CStr(tblMovimento.Fields("NumeroMesa")).PadRight(9, " ")
                 MyConteudo += vbNewLine
                 NumeroMesa = tblMovimento.Fields("NumeroMesa")
@@ -511,19 +511,15 @@ Public Class GerarArquivos
             ' Z2, Z3 and Z9 carry fixed values. The same values are repeated in W2, W3 and W5 and
             ' must be changed together.
             MyConteudo += "11222333000181"
-            MySql = "1234567890"
-            MyConteudo += CStr(MySql).PadRight(14, " ")
-            MySql = "1234"
-            MyConteudo += CStr(MySql).PadRight(14, " ")
-            MySql = "DRANOLIX SOFTWARES CORPORATIVOS LTDA"
-            MyConteudo += MySql.PadRight(50, " ")
+            MyConteudo += "1234567890".PadRight(14, " ")
+            MyConteudo += "1234".PadRight(14, " ")
+            MyConteudo += "DRANOLIX SOFTWARES CORPORATIVOS LTDA".PadRight(50, " ")
             MyConteudo += vbNewLine
 
             'Z3
             MyConteudo += "Z3"
-            MySql = "DRANOLIX"
-            MyConteudo += CStr(MySql).PadRight(50, " ")
-            MyConteudo += CStr(glVersaoPAFNFCe).PadRight(10, " ")
+            MyConteudo += "DRANOLIX".PadRight(50, " ")
+            MyConteudo += glVersaoPAFNFCe.PadRight(10, " ")
             MyConteudo += vbNewLine
 
             'Z4
@@ -545,8 +541,7 @@ Public Class GerarArquivos
             'Z9
             MyConteudo += "Z9"
             MyConteudo += "11222333000181"
-            MySql = "1234567890"
-            MyConteudo += CStr(MySql).PadRight(14, " ")
+            MyConteudo += "1234567890".PadRight(14, " ")
             ' This is the number of Z4 lines, written as six digits.
             MyConteudo += Format(tbNotas.RecordCount, "000000")
             MyConteudo += vbNewLine
@@ -586,7 +581,7 @@ Public Class GerarArquivos
         Open("SELECT MAX(NumeroRequisicao) AS NumeroRequisicao FROM PAFNFCeRequisicaoExterna", tblPedidoPocket, "PAFNFCeRequisicaoExterna")
         ' MAX returns NULL on an empty table, and ValNull turns that into 0, so numbering starts
         ' at 1.
-        lnNumeroRequisicao = glCommander.ValNull(tblPedidoPocket.Fields("NumeroRequisicao"), CStr(0))
+        lnNumeroRequisicao = glCommander.ValNull(tblPedidoPocket.Fields("NumeroRequisicao"), "0")
 
         sDataInicial = Format(byDataInicial, "yyyy-MM-dd")
         sDataFinal = Format(byDataFinal, "yyyy-MM-dd")
@@ -668,19 +663,15 @@ Public Class GerarArquivos
             'W2
             MyConteudo += "W2"
             MyConteudo += "11222333000181"
-            MySql = "1234567890"
-            MyConteudo += CStr(MySql).PadRight(14, " ")
-            MySql = "1234"
-            MyConteudo += CStr(MySql).PadRight(14, " ")
-            MySql = "DRANOLIX SOFTWARES CORPORATIVOS LTDA"
-            MyConteudo += MySql.PadRight(50, " ")
+            MyConteudo += "1234567890".PadRight(14, " ")
+            MyConteudo += "1234".PadRight(14, " ")
+            MyConteudo += "DRANOLIX SOFTWARES CORPORATIVOS LTDA".PadRight(50, " ")
             MyConteudo += vbNewLine
 
             'W3
             MyConteudo += "W3"
-            MySql = "DRANOLIX"
-            MyConteudo += CStr(MySql).PadRight(50, " ")
-            MyConteudo += CStr(glVersaoPAFNFCe).PadRight(10, " ")
+            MyConteudo += "DRANOLIX".PadRight(50, " ")
+            MyConteudo += glVersaoPAFNFCe.PadRight(10, " ")
             MyConteudo += vbNewLine
 
             'W4
@@ -700,8 +691,7 @@ Public Class GerarArquivos
             'W5
             MyConteudo += "W5"
             MyConteudo += "11222333000181"
-            MySql = "1234567890"
-            MyConteudo += CStr(MySql).PadRight(14, " ")
+            MyConteudo += "1234567890".PadRight(14, " ")
             MyConteudo += Format(tblPedidoPocket.RecordCount, "000000")
             MyConteudo += vbNewLine
 
