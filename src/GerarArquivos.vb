@@ -873,7 +873,7 @@ Public Class GerarArquivos
     ''' 0 is rejected.
     ''' </summary>
     Public Sub ConferenciaDeComandaMesa(ByVal byMesa As Integer, Optional ByVal byComanda As Integer = 0)
-        Dim tblComanda, Modelo65 As New Recordset
+        Dim tblComanda, tblTransferencia As New Recordset
         Dim AuxTexto As String = ""
         Dim AuxTotal As Double = 0
         Dim lbEncontrado As Boolean = False
@@ -916,9 +916,9 @@ Public Class GerarArquivos
                         AuxTexto += PAFNFCe.MontaLinha(glCommander.CFixo(tblComanda.Fields("Quantidade") & " x " & tblComanda.Fields("Item"), 44, "T") & glCommander.CFixo("R$-" & Format(tblComanda.Fields("ValorUnitario"), "0.00"), 10, "N") & glCommander.CFixo("R$-" & Format(tblComanda.Fields("ValorUnitario") * tblComanda.Fields("Quantidade"), "0.00"), 10, "N"), True, False, True, False)
                         ' Runs one extra query per cancelled line to show its transfer origin;
                         ' only the first matching row is printed.
-                        Open("SELECT Isnull(' [ Transf. da Mesa ' + Convert(varchar, MesaOrigem) + ' Comanda ' + Convert(varchar, ComandaOrigem) + ' ]', '') as TransferidoDescricao From ComandaTransferencia Where ComandaTransferencia.ControleComanda = " & tblComanda.Fields("ControleComanda"), Modelo65, "ComandaTransferencia")
-                        If Not Modelo65.EOF Then
-                            AuxTexto += PAFNFCe.MontaLinha(glCommander.CFixo(Modelo65.Fields("TransferidoDescricao"), 64, "N"), True, True, True, False)
+                        Open("SELECT Isnull(' [ Transf. da Mesa ' + Convert(varchar, MesaOrigem) + ' Comanda ' + Convert(varchar, ComandaOrigem) + ' ]', '') as TransferidoDescricao From ComandaTransferencia Where ComandaTransferencia.ControleComanda = " & tblComanda.Fields("ControleComanda"), tblTransferencia, "ComandaTransferencia")
+                        If Not tblTransferencia.EOF Then
+                            AuxTexto += PAFNFCe.MontaLinha(glCommander.CFixo(tblTransferencia.Fields("TransferidoDescricao"), 64, "N"), True, True, True, False)
                         End If
                         AuxTexto += PAFNFCe.MontaLinha(glCommander.CFixo("[ CANCELADO ]", 32, "T"), False, True, True, False)
                     End If
@@ -1019,11 +1019,11 @@ Public Class GerarArquivos
     ''' document and saves it as .xml.
     ''' </summary>
     Public Sub GeraXML(ByVal byArquivo As String, ByVal byConteudo As String, ByVal byCaminho As String, ByVal byTblFilial As Recordset)
-        Dim xSql, nroArquivo As String
+        Dim vXml, nroArquivo As String
         Dim oDocNFE As XmlDocument
 
 
-        nroArquivo = "" : xSql = ""
+        nroArquivo = "" : vXml = ""
 
         'CONVERTE CONTEUDO TXT PARA BASE 64
         byConteudo = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(byConteudo))
@@ -1038,13 +1038,13 @@ Public Class GerarArquivos
                 nroArquivo = "III"
         End Select
 
-        xSql = "<menuFiscal xmlns=""http://www.sef.sc.gov.br/nfce"">"
-        xSql += "<arquivo arqSist='PAF-NFC-e interno' arqBD='Banco de dados interno' hora='" + Format(Now(), "HHmmss") + "' data='" + Format(Now(), "ddMMyyyy") + "' nroArquivo='" & nroArquivo & "'>" & byConteudo & "</arquivo>"
-        xSql += "</menuFiscal>"
+        vXml = "<menuFiscal xmlns=""http://www.sef.sc.gov.br/nfce"">"
+        vXml += "<arquivo arqSist='PAF-NFC-e interno' arqBD='Banco de dados interno' hora='" + Format(Now(), "HHmmss") + "' data='" + Format(Now(), "ddMMyyyy") + "' nroArquivo='" & nroArquivo & "'>" & byConteudo & "</arquivo>"
+        vXml += "</menuFiscal>"
 
         'INFO PARA ASSINATURA
         oDocNFE = New XmlDocument()
-        oDocNFE.LoadXml(xSql)
+        oDocNFE.LoadXml(vXml)
         ' AssinarXML appends the Signature element to oDocNFE, so the document is serialized only
         ' after this call.
         AssinarXML(byTblFilial, "xmlns", oDocNFE)
