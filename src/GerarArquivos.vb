@@ -1187,13 +1187,7 @@ Public Class GerarArquivos
     Private Function AssinarDoc(ByVal byTextoAssinar As String) As String
         Dim MyBytes As Byte()
 
-        Dim MyMD5 As New System.Security.Cryptography.MD5CryptoServiceProvider
-
-        Dim MyUTF8 As New System.Text.UTF8Encoding
-
         Dim MyUTF16 As New System.Text.UnicodeEncoding
-
-        MyBytes = MyUTF16.GetBytes(byTextoAssinar)
 
         'Aplicando a criptografia
 
@@ -1217,7 +1211,7 @@ Public Class GerarArquivos
     ''' <remarks></remarks>
     Private Shared Function GeraMD5(ByVal byTexto As String) As [String]
         ' Vetor de bytes para armazenar a chave MD5
-        Dim bytes As Byte() = New Byte(-1) {}
+        Dim bytes As Byte()
         ' Gera uma nova instância da classe MD5
         Using md5Hasher As System.Security.Cryptography.MD5 = System.Security.Cryptography.MD5.Create()
             ' Gera a chave em MD5 para o texto
@@ -1242,13 +1236,6 @@ Public Class GerarArquivos
 
         ' Cria uma instância RSAParameter e carrega com os Cpsparams (nome do Container)
         Dim rsaKey As New System.Security.Cryptography.RSACryptoServiceProvider(cspParams)
-
-        Dim rsaProviderKey As String = rsaKey.ToXmlString(False)
-
-        Dim enc As New System.Text.UnicodeEncoding
-        'Para incluir no Header - Base64
-        Dim PublicKey As String = Convert.ToBase64String(enc.GetBytes(rsaKey.ToXmlString(False)))        'Chave Publica 
-        Dim PrivateKey As String = Convert.ToBase64String(enc.GetBytes(rsaKey.ToXmlString(True)))       'Chave Privada
 
         ' Passing isOAEP False selects PKCS#1 v1.5 padding.
         Return RSACifra(dataToEncrypt, rsaKey.ExportParameters(False), False)
