@@ -219,8 +219,6 @@ Public Class ImpressaoADO2
   Sub PDFTable()
     Dim vPDFTable As PdfPTable
     Dim vPDFTableCell As PdfPCell
-    Dim vNumCols As Byte = 0
-    Dim vFont As Byte = 0
     Dim vLinhaValor As String = ""
     ' This starting value is not expected to equal any built label, so the first record always
     ' opens a group.
@@ -351,8 +349,6 @@ Public Class ImpressaoADO2
   Function Cabecalho() As PdfPTable
     Dim vPDFTableHeader As PdfPTable
     Dim vPDFTableHeaderCell As PdfPCell
-    Dim vNumCols As Byte = 0
-    Dim vFont As Byte = 0
 
     vPDFTableHeader = New PdfPTable(1)
     vPDFTableHeader.TotalWidth = fWidthMaxTable
@@ -387,15 +383,11 @@ Public Class ImpressaoADO2
     Return vPDFTableHeader
   End Function
 
-  ''' <summary>
-  ''' vNumCols receives the horizontal alignment and vFont the vertical one, both mapped from the
-  ''' column's ContentAlignment.
-  ''' </summary>
   Function CabecalhoLinha(byLinha As Integer) As PdfPTable
     Dim vPDFTableHeaderLinha As PdfPTable
     Dim vPDFTableHeaderCell As PdfPCell
-    Dim vNumCols As Byte = 0
-    Dim vFont As Byte = 0
+    Dim vAlinhamentoHorizontal As Byte = 0
+    Dim vAlinhamentoVertical As Byte = 0
 
     vPDFTableHeaderLinha = New PdfPTable(fLinhas(byLinha).ColunasQuantidade)
     vPDFTableHeaderLinha.DefaultCell.Border = Rectangle.NO_BORDER
@@ -410,31 +402,31 @@ Public Class ImpressaoADO2
         Select Case fColunas(vLop).Alinhamento
 
           Case ContentAlignment.BottomLeft, ContentAlignment.MiddleLeft, ContentAlignment.TopLeft
-            vNumCols = Element.ALIGN_LEFT
+            vAlinhamentoHorizontal = Element.ALIGN_LEFT
 
           Case ContentAlignment.BottomCenter, ContentAlignment.MiddleCenter, ContentAlignment.TopCenter
-            vNumCols = Element.ALIGN_CENTER
+            vAlinhamentoHorizontal = Element.ALIGN_CENTER
 
           Case ContentAlignment.BottomRight, ContentAlignment.MiddleRight, ContentAlignment.TopRight
-            vNumCols = Element.ALIGN_RIGHT
+            vAlinhamentoHorizontal = Element.ALIGN_RIGHT
 
         End Select
 
         Select Case fColunas(vLop).Alinhamento
           Case ContentAlignment.TopLeft, ContentAlignment.TopCenter, ContentAlignment.TopRight
-            vFont = Element.ALIGN_TOP
+            vAlinhamentoVertical = Element.ALIGN_TOP
 
           Case ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter, ContentAlignment.MiddleRight
-            vFont = Element.ALIGN_MIDDLE
+            vAlinhamentoVertical = Element.ALIGN_MIDDLE
 
           Case ContentAlignment.BottomLeft, ContentAlignment.BottomCenter, ContentAlignment.BottomRight
-            vFont = Element.ALIGN_BOTTOM
+            vAlinhamentoVertical = Element.ALIGN_BOTTOM
 
         End Select
 
         vPDFTableHeaderCell = New PdfPCell(New Phrase(fColunas(vLop).Descricao, fFontHeader))
-        vPDFTableHeaderCell.HorizontalAlignment = vNumCols
-        vPDFTableHeaderCell.VerticalAlignment = vFont
+        vPDFTableHeaderCell.HorizontalAlignment = vAlinhamentoHorizontal
+        vPDFTableHeaderCell.VerticalAlignment = vAlinhamentoVertical
         vPDFTableHeaderCell.BackgroundColor = BaseColor.LightGray
 
         vPDFTableHeaderLinha.AddCell(vPDFTableHeaderCell)
@@ -450,8 +442,6 @@ Public Class ImpressaoADO2
   Function Agrupamento(byConteudo) As PdfPTable
     Dim vPDFTableCabecalho As PdfPTable
     Dim vPDFTableCelCabecalho As PdfPCell
-    Dim vNumCols As Byte = 0
-    Dim vFont As Byte = 0
 
     vPDFTableCabecalho = New PdfPTable(1)
 
@@ -474,8 +464,8 @@ Public Class ImpressaoADO2
     Dim vPDFTableCell As PdfPCell
     Dim vPDFTableLinha As PdfPTable
     Dim vPDFTableLinhaColunas As PdfPTable
-    Dim vNumCols As Byte = 0
-    Dim vFont As Byte = 0
+    Dim vAlinhamentoHorizontal As Byte = 0
+    Dim vAlinhamentoVertical As Byte = 0
     Dim vLinhaValor As String
 
     vPDFTableLinha = New PdfPTable(1)
@@ -492,25 +482,25 @@ Public Class ImpressaoADO2
             Select Case fColunas(vLop).Alinhamento
 
               Case ContentAlignment.BottomLeft, ContentAlignment.MiddleLeft, ContentAlignment.TopLeft
-                vNumCols = Element.ALIGN_LEFT
+                vAlinhamentoHorizontal = Element.ALIGN_LEFT
 
               Case ContentAlignment.BottomCenter, ContentAlignment.MiddleCenter, ContentAlignment.TopCenter
-                vNumCols = Element.ALIGN_CENTER
+                vAlinhamentoHorizontal = Element.ALIGN_CENTER
 
               Case ContentAlignment.BottomRight, ContentAlignment.MiddleRight, ContentAlignment.TopRight
-                vNumCols = Element.ALIGN_RIGHT
+                vAlinhamentoHorizontal = Element.ALIGN_RIGHT
 
             End Select
 
             Select Case fColunas(vLop).Alinhamento
               Case ContentAlignment.TopLeft, ContentAlignment.TopCenter, ContentAlignment.TopRight
-                vFont = Element.ALIGN_TOP
+                vAlinhamentoVertical = Element.ALIGN_TOP
 
               Case ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter, ContentAlignment.MiddleRight
-                vFont = Element.ALIGN_MIDDLE
+                vAlinhamentoVertical = Element.ALIGN_MIDDLE
 
               Case ContentAlignment.BottomLeft, ContentAlignment.BottomCenter, ContentAlignment.BottomRight
-                vFont = Element.ALIGN_BOTTOM
+                vAlinhamentoVertical = Element.ALIGN_BOTTOM
 
             End Select
 
@@ -535,8 +525,8 @@ Public Class ImpressaoADO2
             End If
 
             vPDFTableCell = New PdfPCell(New Phrase(vLinhaValor, fFont))
-            vPDFTableCell.HorizontalAlignment = vNumCols
-            vPDFTableCell.VerticalAlignment = vFont
+            vPDFTableCell.HorizontalAlignment = vAlinhamentoHorizontal
+            vPDFTableCell.VerticalAlignment = vAlinhamentoVertical
 
             If fBackColor = 0 Then
               vPDFTableCell.BackgroundColor = BaseColor.WHITE
@@ -574,8 +564,8 @@ Public Class ImpressaoADO2
     Dim vPDFTableTotAgrupa As PdfPTable
     Dim vPDFTableTot As PdfPTable
     Dim vPDFTableTotCell As PdfPCell
-    Dim vNumCols As Byte = 0
-    Dim vFont As Byte = 0
+    Dim vAlinhamentoHorizontal As Byte = 0
+    Dim vAlinhamentoVertical As Byte = 0
     Dim vTotaliza As Boolean = False
     Dim vStrTotal As String
 
@@ -615,25 +605,25 @@ Public Class ImpressaoADO2
 
                 Select Case fColunas(vLop).Alinhamento
                   Case ContentAlignment.BottomLeft, ContentAlignment.MiddleLeft, ContentAlignment.TopLeft
-                    vNumCols = Element.ALIGN_LEFT
+                    vAlinhamentoHorizontal = Element.ALIGN_LEFT
 
                   Case ContentAlignment.BottomCenter, ContentAlignment.MiddleCenter, ContentAlignment.TopCenter
-                    vNumCols = Element.ALIGN_CENTER
+                    vAlinhamentoHorizontal = Element.ALIGN_CENTER
 
                   Case ContentAlignment.BottomRight, ContentAlignment.MiddleRight, ContentAlignment.TopRight
-                    vNumCols = Element.ALIGN_RIGHT
+                    vAlinhamentoHorizontal = Element.ALIGN_RIGHT
 
                 End Select
 
                 Select Case fColunas(vLop).Alinhamento
                   Case ContentAlignment.TopLeft, ContentAlignment.TopCenter, ContentAlignment.TopRight
-                    vFont = Element.ALIGN_TOP
+                    vAlinhamentoVertical = Element.ALIGN_TOP
 
                   Case ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter, ContentAlignment.MiddleRight
-                    vFont = Element.ALIGN_MIDDLE
+                    vAlinhamentoVertical = Element.ALIGN_MIDDLE
 
                   Case ContentAlignment.BottomLeft, ContentAlignment.BottomCenter, ContentAlignment.BottomRight
-                    vFont = Element.ALIGN_BOTTOM
+                    vAlinhamentoVertical = Element.ALIGN_BOTTOM
 
                 End Select
                 If byTotalGeral Then
@@ -655,8 +645,8 @@ Public Class ImpressaoADO2
                 End If
 
                 vPDFTableTotCell = New PdfPCell(New Phrase(vStrTotal, fFontHeader))
-                vPDFTableTotCell.HorizontalAlignment = vNumCols
-                vPDFTableTotCell.VerticalAlignment = vFont
+                vPDFTableTotCell.HorizontalAlignment = vAlinhamentoHorizontal
+                vPDFTableTotCell.VerticalAlignment = vAlinhamentoVertical
 
                 vPDFTableTot.AddCell(vPDFTableTotCell)
               Else
