@@ -264,10 +264,10 @@ Public Class SQLiteData
             Dim compressBeforeByte As Byte() = Nothing
             _Tabela.TableName = TableName
             Using ms As New MemoryStream
-                Using decompressionStream As New GZipStream(ms, CompressionMode.Compress, True)
+                Using compressionStream As New GZipStream(ms, CompressionMode.Compress, True)
                     ' The schema is written inline so the reader gets column types back, not only
                     ' strings.
-                    _Tabela.WriteXml(decompressionStream, XmlWriteMode.WriteSchema)
+                    _Tabela.WriteXml(compressionStream, XmlWriteMode.WriteSchema)
                 End Using
                 ' ToArray runs only after the GZipStream is disposed, which flushes its last
                 ' block; leaveOpen True keeps ms usable for this call.

@@ -58,9 +58,9 @@ Module Service
             End If
             RenovarClienteComFalha()
             If msg Then
-                MessageBox.Show("ExecuteService falhou: " + ex.Message.ToString(), "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                MessageBox.Show("ExecuteService falhou: " + ex.Message, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
-            PAFNFCe.glCommander.GravarLog("ExecuteService falhou: " & ex.Message.ToString & " Source: " & source, True, "", "")
+            PAFNFCe.glCommander.GravarLog("ExecuteService falhou: " & ex.Message & " Source: " & source, True, "", "")
             Return False
         End Try
     End Function
@@ -90,9 +90,9 @@ Module Service
             End If
             RenovarClienteComFalha()
             If msg Then
-                MessageBox.Show("ExecuteServiceID falhou: " + ex.Message.ToString(), "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                MessageBox.Show("ExecuteServiceID falhou: " + ex.Message, "Atenção", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
-            PAFNFCe.glCommander.GravarLog("ExecuteServiceID falhou: " & ex.Message.ToString, True, "", "")
+            PAFNFCe.glCommander.GravarLog("ExecuteServiceID falhou: " & ex.Message, True, "", "")
             Return wlResult
         End Try
     End Function
