@@ -670,7 +670,7 @@ Public Class ImpressaoADO2
 
     If byTotalGeral Then
       ' RecordCount covers the whole result, not one group.
-      vPDFTableTotCell = New PdfPCell(New Phrase("Total de Registros: " & CStr(fTblSelect.RecordCount), fFontHeader))
+      vPDFTableTotCell = New PdfPCell(New Phrase("Total de Registros: " & fTblSelect.RecordCount, fFontHeader))
       vPDFTableTotCell.HorizontalAlignment = Element.ALIGN_LEFT
       vPDFTableTotCell.VerticalAlignment = Element.ALIGN_MIDDLE
       vPDFTableTotCell.Border = Rectangle.NO_BORDER
