@@ -1,7 +1,7 @@
 Public Class TesteServico
 
     <Fact>
-    Public Sub OsJobsLeemEGravamPeloServico()
+    Public Sub OsArquivosAImpressaoEAPesquisaPassamPeloServico()
         Dim vPasta As String = Preparar()
         Dim vPorta As Integer = 18000 + New Random().Next(2000)
         ' O stand-in do serviço roda no seu processo, como no README.
@@ -9,11 +9,11 @@ Public Class TesteServico
         vHost.StandardOutput.ReadLine()
         dbGeral = Nothing
         ' O menu roda na sua linha de execução pelo hospedeiro do exemplo, depois de criado o
-        ' formulário da pesquisa, como os globais do módulo fazem antes do Main do exemplo; os jobs
+        ' formulário da pesquisa, como os globais do módulo fazem antes do Main do exemplo; as ações
         ' correm no laço de mensagens do menu, como um clique.
         Dim vErro As Exception = Nothing
         Dim vFalha As Exception = Nothing
-        Dim vJobs As Action(Of Form) = Sub(vMenu)
+        Dim vAcoes As Action(Of Form) = Sub(vMenu)
                                            Try
                                                Assert.Equal({"Arquivos salvos no diretório: '" & vPasta & "'."}, TesteArquivoI.Gerar(vPasta, 3, Format(Today, "dd/MM/yyyy"), Format(Today, "dd/MM/yyyy")))
                                                Assert.Equal("W1,W2,W3,W4,W4,W5", String.Join(",", TesteArquivoI.Linhas(vPasta, "RequisicoesExternas").Select(Function(l) Left(l, 2))))
@@ -48,7 +48,7 @@ Public Class TesteServico
                                                                           Dim vMenu As Form = Application.OpenForms.OfType(Of frmPAFNFce).FirstOrDefault(Function(f) f.Visible)
                                                                           If vMenu Is Nothing Then Exit Sub
                                                                           vTimer.Stop()
-                                                                          vJobs(vMenu)
+                                                                          vAcoes(vMenu)
                                                                       End Sub
                                               vTimer.Start()
                                               Exemplo.Main({"url=http://127.0.0.1:" & vPorta, "impressora=" & glPortaImpressora, "terminal=1"})
